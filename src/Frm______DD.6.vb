@@ -15,6 +15,45 @@ Partial Public Class mFrm集計明細会社DD
     Private Const C_時間帯 As Integer = 18              '
     Private Const C_基本 As Integer = (50 + 0)          'ALL↑
 
+    ' gPara基本 indexes of the basic items that subURIAGE_Where selects on.
+    Private Const C_TENPO As Integer = 3            '店舗
+    Private Const C_CLASS As Integer = 4            '分類
+    Private Const C_BUMON As Integer = 5            'ライン
+    Private Const C_SIKIRI1 As Integer = 6          '部門
+    Private Const C_SIIRE As Integer = 7            '仕入先
+    Private Const C_MAKER As Integer = 8            'メーカー
+    Private Const C_SKBN As Integer = 9             '品種
+    Private Const C_川商コード As Integer = 10      '商品
+    Private Const C_TANCD As Integer = 11           '担当
+    Private Const C_KYAKU As Integer = 12           '顧客
+    Private Const C_KYKSO As Integer = 13           '客層
+    Private Const C_SYUKYUUBUNN As Integer = 14     '酒級
+    Private Const C_報奨区分 As Integer = 15        '報奨区分
+    Private Const C_TANABAN As Integer = 16         '棚番
+    Private Const C_NEBIKI As Integer = 17          '値引
+    Private Const C_NYUURYOKU As Integer = 18       '入力
+    Private Const C_ITAKU As Integer = 19           '委託区分
+    Private Const C_REGNO As Integer = 20           'レジ番号
+    Private Const C_KIGYOU As Integer = 21          '企業
+    Private Const C_CHIKU As Integer = 22           '地区
+    Private Const C_TYMD As Integer = 23            '取引日
+    Private Const C_RANK As Integer = 24            'ランク
+    Private Const C_ZIP As Integer = 25             '郵便番号
+    Private Const C_HINBAN As Integer = 26          '品番
+    Private Const C_COLOR As Integer = 27           'カラーNO
+    Private Const C_SSIZE As Integer = 28           'サイズNO
+    Private Const C_KISETU As Integer = 29          '季節
+    Private Const C_HINKUBN2 As Integer = 30        '品番区分
+    Private Const C_ONE_OAI_DATA As Integer = 31    '業態
+    Private Const C_COLORNM As Integer = 32         'カラー名
+    Private Const C_SSIZENM As Integer = 33         'サイズ名
+    Private Const C_TANNM As Integer = 34           '商品担当者
+    Private Const C_SSDATE As Integer = 35          '販売日付
+    Private Const C_TENGRUP As Integer = 36         '店舗グループ
+    Private Const C_GYOUSYU As Integer = 37         '業態コード
+    Private Const C_出荷日 As Integer = 44          '出荷日
+    Private Const C_入り数 As Integer = 45          '入数
+
     'ＳＱＬ文毎(各々はクエリーを示す).
 
 

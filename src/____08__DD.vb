@@ -35,7 +35,6 @@ Partial Public Class mFrm集計明細会社DD
 
 
     '----------------------------------------------- 
-    Private Const C_基本 As Integer = 50
     Public gintIni会社 As Integer
     '-----------------------------------------------
     '[SQL作成関連変数]
