@@ -32,7 +32,7 @@ Partial Public Class mFrm集計明細会社DD
                     ' These codes put only a constant column in the head and add nothing to GROUP
                     ' BY. They take no separating comma there, so no empty item appears between
                     ' commas.
-                    Case 2, 12, 13, 17, 18, 19, 20, 21, 22, 23, 24, 25, 37, 40, 44, 45, 47, 48, 49, 50
+                    Case 2, 12, 13, 17, 18, 20, 21, 22, 23, 24, 25, 40, 44, 45, 47, 48, 49, 50
                         'NULL挿入用のスキップ
                     Case Else
                         Me.mstrSQL_Group = Me.mstrSQL_Group & " , "
@@ -188,7 +188,7 @@ Partial Public Class mFrm集計明細会社DD
                     End If
 
                 Case 35 'SS日 
-                    Me.mstrSQL_Head = Me.mstrSQL_Head & " NVL(D.SSADATE,  0 ) AS " & Me.mstr基本(inti)
+                    Me.mstrSQL_Head = Me.mstrSQL_Head & " NVL(D.SSDATE,  0 ) AS " & Me.mstr基本(inti)
                     Me.mstrSQL_Group = Me.mstrSQL_Group & " NVL(D.SSDATE,0) "
                     If Me.blnTable(3) = False Then
                         Call subSYOHN_Add()

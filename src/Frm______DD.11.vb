@@ -91,7 +91,7 @@ Partial Public Class mFrm集計明細会社DD
                 Case 33 : mstrSQL_Head &= " NVL(A.SSIZE,' ' ) AS " & mstr基本(int基本) : mstrSQL_Group &= " A.SSIZE "           'サイズ名称
                 Case 34 : mstrSQL_Head &= " NVL(D.TANTO,  0 ) AS " & mstr基本(int基本) : mstrSQL_Group &= " NVL(D.TANTO,0) "         '商品担当者
                     If blnTable(3) = False Then subSYOHN_Add()
-                Case 35 : mstrSQL_Head &= " NVL(D.SSADATE,  0 ) AS " & mstr基本(int基本) : mstrSQL_Group &= " NVL(D.SSDATE,0) "         '更新日付
+                Case 35 : mstrSQL_Head &= " NVL(D.SSDATE,  0 ) AS " & mstr基本(int基本) : mstrSQL_Group &= " NVL(D.SSDATE,0) "         '更新日付
                     If blnTable(3) = False Then subSYOHN_Add()
                 ' Store columns come from I, which is added through subTENPO_ADD under the
                 ' blnTable(7) guard.

@@ -163,7 +163,7 @@ Partial Public Class mFrm集計明細会社DD
                     If blnTable(3) = True Then Else Call subSYOHN_Add()
 
                 Case 35     '定番開始日
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SSADATE,  0 ) AS " & mstr基本(intCode)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SSDATE,  0 ) AS " & mstr基本(intCode)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.SSDATE,0) "
                     If blnTable(3) = True Then Else Call subSYOHN_Add()
                 Case 36

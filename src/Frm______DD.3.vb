@@ -528,6 +528,8 @@ NextWhere:
         mstrSQL_Item = ""
 
         mstrSQL_From = " FROM  HACYU A "
+        mstrSQL_From5 = ""
+        mstrSQL_Where5 = ""
 
         ' The filter always starts by dropping rows whose DELDATE is not 0. Every later clause is
         ' appended with AND, so this base condition must stay first.

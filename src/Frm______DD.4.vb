@@ -85,7 +85,7 @@ Partial Public Class mFrm集計明細会社DD
 		mstr明細(C_端末番号) = "       "      '宣伝費
 		mstr明細(C_時間帯) = "_COUNT"     'カウント
 		mstr明細(C_予５) = "_HINBAN"    '品番 
-		mstr明細(20) = "_NAME "    '名称
+		mstr明細(20) = "_NAME"    '名称
 
 
 		mstr取得(1) = "SZAI_TA"      '棚卸売価金額 

@@ -588,13 +588,15 @@ EXIT_001:
                     " NVL(A.MAKER  ,0 ) AS " & _
                     " " & mstr基本(8) & ""
         ' Items added by subHINBAN_Item start with a comma and follow this column.
-        mstrSQL_Head = mstrSQL_Head + " ,NVL(A.HINBAN ,0 ) AS " & _
+        mstrSQL_Head = mstrSQL_Head + " ,NVL(A.HINBAN ,' ' ) AS " & _
                     " " & mstr基本(26) & ""
 
         'Else想定外の処理の為（念のため）！（分析区分範囲がFromＴｏの場合そんな項目はないのだが）
         mstrSQL_Item = " " 'FROM 画面にて作成.品番Ｍ
 
         mstrSQL_From = " FROM  HINBAN  A "
+        mstrSQL_From5 = ""
+        mstrSQL_Where5 = ""
         mstrSQL_Where = " WHERE  A.KAISYA = " & gintIni会社
 
         '---------------------------------------------------------------------
@@ -635,7 +637,7 @@ EXIT_001:
 
                     Case 1                              '  日付 品番M  Itemの場合保留（別扱いにて）
                         mstrSQL_Item = mstrSQL_Item & _
-                                    " ,NVL(A.ITEM　 ,0 ) AS " & strItem
+                                    " ,NVL(A.ITEM  ,0 ) AS " & strItem
 
                     Case 2                              '-- メーカー ------------------------
                         mstrSQL_Item = mstrSQL_Item & _

@@ -471,6 +471,8 @@ Partial Public Class mFrm集計明細会社DD
         mstrSQL_Head = mstrSQL_Head & gParaヒント(6).strHinto
         mstrSQL_Item = ""
         mstrSQL_From = " FROM  HACYU A "
+        mstrSQL_From5 = ""
+        mstrSQL_Where5 = ""
         mstrSQL_Where = " WHERE  A.DELDATE = 0 "
 
         If gblnKaisya_FT = False Then
@@ -492,8 +494,6 @@ Partial Public Class mFrm集計明細会社DD
         subHACYU_Item(int取得)
         subHACYU_Where()
 
-        ' mstrSQL_From5 and mstrSQL_Where5 are not reset in this routine, so they still hold
-        ' whatever was in them when it was called.
         mstrSQL = mstrSQL_Head & mstrSQL_Item & mstrSQL_From & mstrSQL_From5 & _
         mstrSQL_Where & mstrSQL_Where5 & mstrSQL_Group
     End Sub

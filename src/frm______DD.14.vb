@@ -417,7 +417,7 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Item = mstrSQL_Item & " ,NVL(D.TANTO,  0 ) AS " & Replace(mstr基本(intGROUP), "G", "T")
                     If blnTable(3) = False Then subSYOHN_Add()
                 Case 35
-                    mstrSQL_Item = mstrSQL_Item & " ,NVL(D.SSADATE,  0 ) AS " & Replace(mstr基本(intGROUP), "G", "T")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(D.SSDATE,  0 ) AS " & Replace(mstr基本(intGROUP), "G", "T")
                     If blnTable(3) = False Then subSYOHN_Add()
                 Case 36
                     mstrSQL_Item = mstrSQL_Item & " ,NVL(I.GRUP,  0 ) AS " & Replace(mstr基本(intGROUP), "GT", "TT")

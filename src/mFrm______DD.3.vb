@@ -46,8 +46,6 @@ Partial Public Class mFrm集計明細会社DD
         End If
         '----　 修正　2015/11/10　-----
 
-        mstrSQL_Where = " WHERE  A.KAISYA = " & gintIni会社 & " AND A.DELDATE = 0 "
-
         mstrSQL_Group = ""
         ' Must run before any join helper adds to mstrSQL_From.
         Call subTable_Chk_Clear()
@@ -175,6 +173,9 @@ Partial Public Class mFrm集計明細会社DD
                 ' DoEvents lets the form repaint and handle pending clicks, such as on btnCancel,
                 ' between queries, because this loop otherwise holds the UI thread.
                 System.Windows.Forms.Application.DoEvents()
+                ' The flag is tested once per kind outside 41 to 49, so a cancel takes effect
+                ' before the next query starts, never during a running one.
+                If gblnCancel Then Exit For
 
                 If gPara取得(intLoop).blnGetFlag Then
 
@@ -291,10 +292,6 @@ Partial Public Class mFrm集計明細会社DD
                     intDATA_Co = fncDATA_Get(intLoop)
 
                 End If
-
-                ' The flag is tested once per kind outside 41 to 49, so a cancel takes effect
-                ' before the next query starts, never during a running one.
-                If gblnCancel Then Exit For
             End If
         Next
 

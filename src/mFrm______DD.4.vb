@@ -119,7 +119,7 @@ Partial Public Class mFrm集計明細会社DD
                 mstrSQL_Head = mstrSQL_Head & " ,"
                 ' Codes 17 and above 37 write no GROUP BY term, so they skip the comma there. The
                 ' select list still gets a comma for every item after the first.
-                If int明細項目値 = C_端末番号 Or int明細項目値 = 31 Or int明細項目値 > 37 Then
+                If int明細項目値 = C_端末番号 Or int明細項目値 > 37 Then
                 Else
                     mstrSQL_Group = mstrSQL_Group & " ,"
                 End If
@@ -161,8 +161,8 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.TTANTO,  0 )  " & mstr基本(int明細項目値)
                     mstrSQL_Group = mstrSQL_Group & " T.TTANTO "
                 Case 12
-                    mstrSQL_Head = mstrSQL_Head & " NVL(T.TKYAKU,  0 ) AS " & mstr基本(int明細項目値)
-                    mstrSQL_Group = mstrSQL_Group & " T.TKYAKU "
+                    mstrSQL_Head = mstrSQL_Head & " NVL(T.TKAYKU,  0 ) AS " & mstr基本(int明細項目値)
+                    mstrSQL_Group = mstrSQL_Group & " T.TKAYKU "
                 Case 13
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.TKYKSO,  0 ) AS " & mstr基本(int明細項目値)
                     mstrSQL_Group = mstrSQL_Group & " T.TKYKSO "
@@ -191,7 +191,7 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.TURKIN,  0 ) AS " & mstr基本(int明細項目値)
                     mstrSQL_Group = mstrSQL_Group & " T.TURKIN "
                 Case 22
-                    mstrSQL_Head = mstrSQL_Head & " NVL(T.THIKU, 0 ) AS " & mstr基本(int明細項目値)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(T.TCHIKU, 0 ) AS " & mstr基本(int明細項目値)
                     mstrSQL_Group = mstrSQL_Group & " NVL(T.TCHIKU ,0) "
                 Case 23
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.TTYMD, 0 ) AS " & mstr基本(int明細項目値)
@@ -311,7 +311,7 @@ Partial Public Class mFrm集計明細会社DD
                     ' leave any other G in place.
                     mstrSQL_Item = mstrSQL_Item & " ,NVL(A.DDATE,  0 ) AS  " & Replace(mstr基本(int明細項目値), "G", "T")
                 Case 2
-                    mstrSQL_Item = mstrSQL_Item & " NVL(A.UTIME,  0 ) AS  " & Replace(mstr基本(int明細項目値), "G", "T")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(A.UTIME,  0 ) AS  " & Replace(mstr基本(int明細項目値), "G", "T")
                 Case 3
                     mstrSQL_Item = mstrSQL_Item & " ,NVL(A.TENPO,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
                 Case 4
@@ -345,9 +345,9 @@ Partial Public Class mFrm集計明細会社DD
                 Case 11
                     mstrSQL_Item = mstrSQL_Item & " ,NVL(A.TANTO,  0 )  " & Replace(mstr基本(int明細項目値), "G", "T")
                 Case 12
-                    mstrSQL_Item = mstrSQL_Item & " NVL(A.KYAKU,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(A.KYAKU,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
                 Case 13
-                    mstrSQL_Item = mstrSQL_Item & " NVL(A.KYKSO,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(A.KYKSO,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
                 Case 14
                     mstrSQL_Item = mstrSQL_Item & " ,NVL(D.SYUKYU,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
                     If blnTable(3) = False Then
@@ -366,7 +366,7 @@ Partial Public Class mFrm集計明細会社DD
                 Case 17 '端末
                     mstrSQL_Item = mstrSQL_Item & " ,0  AS " & Replace(mstr基本(int明細項目値), "G", "T")
                 Case 18
-                    mstrSQL_Item = mstrSQL_Item & " NVL(F.ESUB,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(F.ESUB,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
                     If blnTable(4) = False Then
                         Call subTimeZone_Add()
                     End If
@@ -376,28 +376,28 @@ Partial Public Class mFrm集計明細会社DD
                         Call subSYOHN_Add()
                     End If
                 Case 20
-                    mstrSQL_Item = mstrSQL_Item & " NVL(A.REGNO,  0 ) AS " & Replace(mstr基本(int明細項目値), "GREG", "TREG")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(A.REGNO,  0 ) AS " & Replace(mstr基本(int明細項目値), "GREG", "TREG")
                 Case 21
-                    mstrSQL_Item = mstrSQL_Item & " NVL(A.URKIN,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(A.URKIN,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
                 Case 22
-                    mstrSQL_Item = mstrSQL_Item & " NVL(G.CHIKU, 0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(G.CHIKU, 0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
                     If blnTable(5) = False Then
                         Call subKMF_Add()
                     End If
                 Case 23
-                    mstrSQL_Item = mstrSQL_Item & " NVL(G.TYMD, 0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(G.TYMD, 0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
                     If blnTable(5) = False Then
                         Call subKMF_Add()
                     End If
                 Case 24
-                    mstrSQL_Item = mstrSQL_Item & " NVL(G.RANK, 0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(G.RANK, 0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
                     If blnTable(5) = False Then
                         Call subKMF_Add()
                     End If
                 Case 25
                     ' Hyphens are stripped before TO_NUMBER, so '123-4567' groups as 1234567. A
                     ' code with any other non-digit makes Oracle reject the whole query.
-                    mstrSQL_Item = mstrSQL_Item & " NVL(TO_NUMBER(REPLACE(G.ZIPCD,'-','')),0) AS " & Replace(mstr基本(int明細項目値), "G", "T")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(TO_NUMBER(REPLACE(G.ZIPCD,'-','')),0) AS " & Replace(mstr基本(int明細項目値), "G", "T")
                     If blnTable(5) = False Then
                         Call subKMF_Add()
                     End If
@@ -426,7 +426,7 @@ Partial Public Class mFrm集計明細会社DD
                         Call subSYOHN_Add()
                     End If
                 Case 35
-                    mstrSQL_Item = mstrSQL_Item & " ,NVL(D.SSADATE,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
+                    mstrSQL_Item = mstrSQL_Item & " ,NVL(D.SSDATE,  0 ) AS " & Replace(mstr基本(int明細項目値), "G", "T")
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()
                     End If

@@ -425,7 +425,7 @@ Partial Public Class mFrm集計明細会社DD
                     End If
 
                 Case 35    '単品項目・品番の商品集計日付 
-                    mstrSQL_Head = mstrSQL_Head + " NVL(D.SSADATE,  0 ) AS " + mstr基本(int番号)
+                    mstrSQL_Head = mstrSQL_Head + " NVL(D.SSDATE,  0 ) AS " + mstr基本(int番号)
                     mstrSQL_Group = mstrSQL_Group + " NVL(D.SSDATE,0) "
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()

@@ -520,8 +520,9 @@ Partial Public Class mFrm集計明細会社DD
                 Call sub顧客CCD_TO_CD()
             End If
             Call subMain_Syori()
-            ' Counted before sorting; the sorted copy holds the same rows.
-            gintRowCo = mdtb明細.Rows.Count
+            ' Counted before sorting; the sorted copy holds the same rows. A cancelled or refused
+            ' run counts 0, as fncDATA_Get sets it.
+            gintRowCo = If(gblnCancel, 0, mdtb明細.Rows.Count)
 
             ' Clone copies only the schema. Rows are imported in DataView order, so the returned
             ' table is already sorted. strSORT must name existing columns, or setting Sort throws.

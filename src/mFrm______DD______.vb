@@ -257,7 +257,7 @@ Partial Public Class mFrm集計明細会社DD
                         Call subSYOHN_Add()
                     End If
                 Case 31      'サイズ区分
-
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(intKMF項目)
                 Case 32      '色
                     mstrSQL_Head = mstrSQL_Head & " NVL(A.COLOR,' ' ) AS " & mstr基本(intKMF項目)
                     mstrSQL_Group = mstrSQL_Group & " A.COLOR "
@@ -272,7 +272,7 @@ Partial Public Class mFrm集計明細会社DD
                         Call subSYOHN_Add()
                     End If
                 Case 35 ' 登録日付   
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SSADATE,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SSDATE,  0 ) AS " & mstr基本(intKMF項目)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.SSDATE,0) "
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()

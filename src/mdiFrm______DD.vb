@@ -454,6 +454,7 @@ Partial Public Class mFrm集計明細会社DD
 
                     '他のテーブルに同一フィールドがある場合追加する
                     mstrSQL_Group = mstrSQL_Group & " H.CYOUAI "
+                    If blnTable(6) = False Then Call subSIIRE_ADD_YOSAN()
 
                 Case 46  '基本項目
                     mstrSQL_Head = mstrSQL_Head & " NVL(A.KAISYA,0  ) AS " & mstr基本(AR_i) '項目名称
@@ -630,7 +631,7 @@ Partial Public Class mFrm集計明細会社DD
             Else
                 mstrSQL_Head = mstrSQL_Head & " , "
                 Select Case AR_i
-                    Case 1, 3, 11, 29, 36, 37
+                    Case 1, 3, 29, 36, 37
                         mstrSQL_Group = mstrSQL_Group & " , "
                     Case 46
                         mstrSQL_Group = mstrSQL_Group & " , "
@@ -803,7 +804,7 @@ Partial Public Class mFrm集計明細会社DD
             Else
                 mstrSQL_Head = mstrSQL_Head & " , "
                 Select Case AR_i
-                    Case 1, 3, 11, 29, 34
+                    Case 1, 3, 29, 34
                         mstrSQL_Group = mstrSQL_Group & " , "
                     Case 46
                         mstrSQL_Group = mstrSQL_Group & " , "
