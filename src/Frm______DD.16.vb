@@ -33,7 +33,7 @@ Partial Public Class mFrm集計明細会社DD
                     ' group comma is skipped for them. Example: mintGroup = {1, 20, 3} gives a
                     ' select list with two commas but "GROUP BY A.SDATE , A.TENPO" with one. This
                     ' list must match the cases below that add no group expression.
-                    Case 18, 20 To 25, 30 To 31, 38 To 45, 47 To 50
+                    Case 12, 13, 18, 20 To 25, 30 To 31, 38 To 45, 47 To 50
                         GoTo Next_INDEX
                 End Select
 
@@ -195,7 +195,7 @@ Next_INDEX:
                     End If
 
                 Case 35 '手入力締め日
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SSADATE,  0 ) AS " & mstr基本(j)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SSDATE,  0 ) AS " & mstr基本(j)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.SSDATE,0) "
 
                     If blnTable(3) Then

@@ -161,10 +161,10 @@ Partial Public Class mFrm集計明細会社DD
                         subTanaSYOHN_Add()
                     End If
                 Case 35
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SSADATE,  0 ) AS " & mstr基本(iGroupNo)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SSDATE,  0 ) AS " & mstr基本(iGroupNo)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.SSDATE,0) "
                     If blnTable(3) = False Then
-                        subSYOHN_Add()
+                        subTanaSYOHN_Add()
                     End If
                 Case 36
                     mstrSQL_Head = mstrSQL_Head & " NVL(I.GRUP,  0 ) AS " & mstr基本(iGroupNo)

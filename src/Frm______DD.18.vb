@@ -271,23 +271,23 @@ Partial Public Class mFrm集計明細会社DD
                             If gstrHINBANFrom.Trim = gstrHINBANTo.Trim Then
                                 ' Single quotes are doubled so a value containing a quote stays
                                 ' inside the SQL literal.
-                                mstrSQL_Where = mstrSQL_Where & "  AND  A.HINBAN = '" & gstrHINBANFrom.Trim.Replace("'", "''") & "'"
+                                mstrSQL_Where = mstrSQL_Where & "  AND  Y.HINBAN = '" & gstrHINBANFrom.Trim.Replace("'", "''") & "'"
                             Else
                                 ' An empty start with fifteen z's as the end means no limit, so no
                                 ' condition is added.
                                 If gstrHINBANFrom.Trim = "" And gstrHINBANTo.Trim = "zzzzzzzzzzzzzzz" Then
                                 Else
-                                    mstrSQL_Where = mstrSQL_Where & " AND " & " A.HINBAN " & " BETWEEN '" & gstrHINBANFrom.Trim.Replace("'", "''") & "' AND '" & gstrHINBANTo.Trim.Replace("'", "''") & "'"
+                                    mstrSQL_Where = mstrSQL_Where & " AND " & " Y.HINBAN " & " BETWEEN '" & gstrHINBANFrom.Trim.Replace("'", "''") & "' AND '" & gstrHINBANTo.Trim.Replace("'", "''") & "'"
                                 End If
                             End If
                             '------------------------------------------------------------------------------------
                             ' /基本情報/色コード
                         Case 27
                             If .lngFrom = .lngTo Then
-                                mstrSQL_Where = mstrSQL_Where & "  AND  A.COLONO = " & CStr(.lngFrom)
+                                mstrSQL_Where = mstrSQL_Where & "  AND  Y.COLONO = " & CStr(.lngFrom)
                             Else
                                 If Not (.lngFrom = 0 And .lngTo >= 9999) Then
-                                    mstrSQL_Where = mstrSQL_Where & "  AND  A.COLONO" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
+                                    mstrSQL_Where = mstrSQL_Where & "  AND  Y.COLONO" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
                                 End If
                             End If
 
@@ -295,23 +295,23 @@ Partial Public Class mFrm集計明細会社DD
                             ' /基本情報/サイズコード
                         Case 28
                             If .lngFrom = .lngTo Then
-                                mstrSQL_Where = mstrSQL_Where & "  AND  A.SIZENO = " & CStr(.lngFrom)
+                                mstrSQL_Where = mstrSQL_Where & "  AND  Y.SIZENO = " & CStr(.lngFrom)
                             Else
                                 If Not (.lngFrom = 0 And .lngTo >= 9999) Then
-                                    mstrSQL_Where = mstrSQL_Where & "  AND  A.SIZENO" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
+                                    mstrSQL_Where = mstrSQL_Where & "  AND  Y.SIZENO" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
                                 End If
                             End If
                             '------------------------------------------------------------------------------------
                             ' /基本情報/季節
                         Case 29
                             If mblnKisetuFree = True Then
-                                mstrSQL_Where = mstrSQL_Where & "  AND  A.KISETU " & mstrWhereInKisetu
+                                mstrSQL_Where = mstrSQL_Where & "  AND  Y.KISETU " & mstrWhereInKisetu
                             Else
                                 If .lngFrom = .lngTo Then
-                                    mstrSQL_Where = mstrSQL_Where & "  AND  A.KISETU = " & CStr(.lngFrom)
+                                    mstrSQL_Where = mstrSQL_Where & "  AND  Y.KISETU = " & CStr(.lngFrom)
                                 Else
                                     If Not (.lngFrom = 0 And .lngTo >= 10000 - 1) Then
-                                        mstrSQL_Where = mstrSQL_Where & "  AND  A.KISETU" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
+                                        mstrSQL_Where = mstrSQL_Where & "  AND  Y.KISETU" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
                                     End If
                                 End If
                             End If
@@ -327,13 +327,13 @@ Partial Public Class mFrm集計明細会社DD
                             ' /コードマスタ/色名カナ
                         Case 32
                             If gstrCOLORNMFrom.Trim = gstrCOLORNMTo.Trim Then
-                                mstrSQL_Where = mstrSQL_Where & "  AND  A.COLOR = '" & gstrCOLORNMFrom.Trim.Replace("'", "''") & "'"
+                                mstrSQL_Where = mstrSQL_Where & "  AND  Y.COLOR = '" & gstrCOLORNMFrom.Trim.Replace("'", "''") & "'"
                             Else
                                 ' For colour and size names the no-limit end is ten z's, not
                                 ' fifteen as for the product number.
                                 If gstrCOLORNMFrom.Trim = "" And gstrCOLORNMTo.Trim = "zzzzzzzzzz" Then
                                 Else
-                                    mstrSQL_Where = mstrSQL_Where & " AND " & " A.COLOR " & " BETWEEN '" & gstrCOLORNMFrom.Trim.Replace("'", "''") & "' AND '" & gstrCOLORNMTo.Trim.Replace("'", "''") & "'"
+                                    mstrSQL_Where = mstrSQL_Where & " AND " & " Y.COLOR " & " BETWEEN '" & gstrCOLORNMFrom.Trim.Replace("'", "''") & "' AND '" & gstrCOLORNMTo.Trim.Replace("'", "''") & "'"
                                 End If
                             End If
 
@@ -341,11 +341,11 @@ Partial Public Class mFrm集計明細会社DD
                             ' /コードマスタ/サイズ符号
                         Case 33
                             If gstrSIZENMFrom.Trim = gstrSIZENMTo.Trim Then
-                                mstrSQL_Where = mstrSQL_Where & "  AND  A.SSIZE = '" & gstrSIZENMFrom.Trim.Replace("'", "''") & "'"
+                                mstrSQL_Where = mstrSQL_Where & "  AND  Y.SSIZE = '" & gstrSIZENMFrom.Trim.Replace("'", "''") & "'"
                             Else
                                 If gstrSIZENMFrom.Trim = "" And gstrSIZENMTo.Trim = "zzzzzzzzzz" Then
                                 Else
-                                    mstrSQL_Where = mstrSQL_Where & " AND " & " A.SSIZE " & " BETWEEN '" & gstrSIZENMFrom.Trim.Replace("'", "''") & "' AND '" & gstrSIZENMTo.Trim.Replace("'", "''") & "'"
+                                    mstrSQL_Where = mstrSQL_Where & " AND " & " Y.SSIZE " & " BETWEEN '" & gstrSIZENMFrom.Trim.Replace("'", "''") & "' AND '" & gstrSIZENMTo.Trim.Replace("'", "''") & "'"
                                 End If
                             End If
 
@@ -363,14 +363,12 @@ Partial Public Class mFrm集計明細会社DD
                             '------------------------------------------------------------------------------------
                             ' /部門マスタ/部門グループコード
                         Case 35
-                            ' This uses the same blnTable(3) flag as the Q/D product join, and the
-                            ' condition needs alias D in the FROM text.
-                            If blnTable(3) = False Then subSYOHN_Add()
+                            If blnTable(3) = False Then subTanaSYOHN_Add()
                             If .lngFrom = .lngTo Then
-                                mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.SSDATE , 0 ) = " & CStr(.lngFrom)
+                                mstrSQL_Where = mstrSQL_Where & "  AND  NVL(Q.SSDATE , 0 ) = " & CStr(.lngFrom)
                             Else
                                 If Not (.lngFrom = 0 And .lngTo >= 99999999) Then
-                                    mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.SSDATE , 0 ) BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
+                                    mstrSQL_Where = mstrSQL_Where & "  AND  NVL(Q.SSDATE , 0 ) BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
                                 End If
                             End If
 

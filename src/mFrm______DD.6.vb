@@ -474,13 +474,13 @@ SET_NEXT:
         ' This WHERE, together with everything later appended to mstrSQL_Where, becomes the
         ' WHERE of the grouping subquery. mstrSQL_From1 closes that subquery and opens the
         ' outer WHERE.
-        mstrSQL_Where = " WHERE  A.DELDATE = 0 AND A.TNAERR = 0 "
+        mstrSQL_Where = " WHERE  Y.DELDATE = 0 AND Y.TNAERR = 0 "
 
         '会社条件
         If gblnKaisya_FT = False Then
-            mstrSQL_Where = mstrSQL_Where & " AND A.KAISYA = " & gintIni会社
+            mstrSQL_Where = mstrSQL_Where & " AND Y.KAISYA = " & gintIni会社
         Else
-            mstrSQL_Where = mstrSQL_Where & " AND A.KAISYA BETWEEN " & gintKaisya_S & " AND " & gintKaisya_E
+            mstrSQL_Where = mstrSQL_Where & " AND Y.KAISYA BETWEEN " & gintKaisya_S & " AND " & gintKaisya_E
         End If
 
 

@@ -64,7 +64,19 @@ Namespace Oracle.DataAccess.Client
                     s = s.Substring(0, intOpen + 1) & fncSegment(strInner) & s.Substring(intClose)
                 End If
             Next
+            ' Each SELECT of a UNION on its own.
             strMask = fncMask(s)
+            Dim sb As New StringBuilder()
+            Dim intPart As Integer = 0
+            For Each mUnion As Match In Regex.Matches(strMask, "\bUNION(\s+ALL)?\b", RegexOptions.IgnoreCase)
+                sb.Append(fncBlock(s.Substring(intPart, mUnion.Index - intPart))).Append(mUnion.Value)
+                intPart = mUnion.Index + mUnion.Length
+            Next
+            Return sb.Append(fncBlock(s.Substring(intPart))).ToString()
+        End Function
+
+        Private Function fncBlock(ByVal s As String) As String
+            Dim strMask As String = fncMask(s)
             If Not Regex.IsMatch(strMask, "^\s*SELECT\b", RegexOptions.IgnoreCase) Then Return s
             If Not strMask.Contains("(+)") Then Return s
 

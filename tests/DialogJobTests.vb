@@ -31,6 +31,9 @@ Public Class DialogJobTests
         Assert.Equal({"GDBNRI=0,URI_KOSU=12,URI_DKEI=120", "GDBNRI=7,URI_KOSU=3,URI_DKEI=30"}, Run23({4}))
         Assert.Equal({"GTENGRP=0,URI_KOSU=12,URI_DKEI=120", "GTENGRP=40,URI_KOSU=3,URI_DKEI=30"}, Run23({36}))
         Assert.Equal({"GCHIKU=0,URI_KOSU=12,URI_DKEI=120", "GCHIKU=3,URI_KOSU=3,URI_DKEI=30"}, Run23({22}))
+        ' Departments of ZKUBN 2 are left out on request; those without master stay.
+        Dialog.Exec("UPDATE BUMON SET ZKUBN = 2 WHERE CD = 12")
+        Assert.Equal({"GBUNRI=0,URI_KOSU=8,URI_DKEI=80", "GBUNRI=100,URI_KOSU=3,URI_DKEI=30"}, Run23({5}, Sub(f) f.gblnBumonZkubnNot2 = True))
     End Sub
 
     <Fact>
