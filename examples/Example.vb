@@ -48,12 +48,23 @@ Module Example
                         frm.gParaソート(i + 1).intSort_Type = If(p.Length > 1 AndAlso p(1) = "desc", 1, 0)
                     Next
                 Case "total41", "total42", "total43", "total44", "total45", "total46", "total47", "total48", "total49"
-                    frm.gPara取得(CInt(strName.Substring(5))).blnGetFlag = True
+                    Dim intTotal As Integer = CInt(strName.Substring(5))
+                    frm.gPara取得(intTotal).blnGetFlag = True
                     For Each s As String In lst
                         Dim p() As String = s.Split(":"c)
-                        Dim objKind As Object = frm.gPara取得(CInt(p(0)))
-                        objKind.GetType().GetField("intTotal" & strName.Substring(5)).SetValue(objKind, CInt(p(1)))
-                        frm.gPara取得(CInt(p(0))) = CType(objKind, mFrm集計明細会社DD.取得項目)
+                        With frm.gPara取得(CInt(p(0)))
+                            Select Case intTotal
+                                Case 41 : .intTotal41 = CInt(p(1))
+                                Case 42 : .intTotal42 = CInt(p(1))
+                                Case 43 : .intTotal43 = CInt(p(1))
+                                Case 44 : .intTotal44 = CInt(p(1))
+                                Case 45 : .intTotal45 = CInt(p(1))
+                                Case 46 : .intTotal46 = CInt(p(1))
+                                Case 47 : .intTotal47 = CInt(p(1))
+                                Case 48 : .intTotal48 = CInt(p(1))
+                                Case 49 : .intTotal49 = CInt(p(1))
+                            End Select
+                        End With
                     Next
                 Case "slot"
                     frm.gintDataTableNo = CInt(strValue)

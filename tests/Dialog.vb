@@ -68,8 +68,10 @@ Public Module Dialog
         frm.gintDataTableNo = 1
         setup(frm)
         MessageCount = 0
-        Using tmr As New Timer With {.Interval = 100}
-            AddHandler tmr.Tick,
+        ' Two timers: under Mono a timer does not tick again while its own handler runs, so a
+        ' message box that onTick opens is answered by the other.
+        Using tmrAnswer As New Timer With {.Interval = 100}, tmrTick As New Timer With {.Interval = 100}
+            AddHandler tmrAnswer.Tick,
                 Sub()
                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
                         If f IsNot frm Then
@@ -77,9 +79,10 @@ Public Module Dialog
                             f.Close()
                         End If
                     Next
-                    If onTick IsNot Nothing Then onTick(frm)
                 End Sub
-            tmr.Start()
+            AddHandler tmrTick.Tick, Sub() If onTick IsNot Nothing Then onTick(frm)
+            tmrAnswer.Start()
+            tmrTick.Start()
             frm.ShowDialog()
         End Using
         Return frm

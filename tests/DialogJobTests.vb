@@ -199,10 +199,9 @@ Public Class DialogJobTests
             End Sub,
             Sub(f)
                 ' The button shows the kind in hand; after kind 23 the next tick lands between kinds.
-                ' The click runs after the tick, so that the next tick can answer its message.
                 If Not blnClicked AndAlso f.Controls("btnCancel").Text.EndsWith("(23)") Then
                     blnClicked = True
-                    f.BeginInvoke(New MethodInvoker(AddressOf CType(f.Controls("btnCancel"), Button).PerformClick))
+                    CType(f.Controls("btnCancel"), Button).PerformClick()
                 End If
             End Sub)
         Assert.True(frm.gblnCancel)
