@@ -12,7 +12,6 @@ Namespace Oracle.DataAccess.Client
     ''' and opens the PostgreSQL database it names.
     ''' </summary>
     Public Class OracleConnection
-        Implements IDisposable
 
         Friend mcnn As NpgsqlConnection
         Public Property ConnectionString As String = ""
@@ -62,14 +61,9 @@ Namespace Oracle.DataAccess.Client
         Public Sub Close()
             If mcnn IsNot Nothing Then mcnn.Close()
         End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            If mcnn IsNot Nothing Then mcnn.Dispose()
-        End Sub
     End Class
 
     Public Class OracleCommand
-        Implements IDisposable
 
         Public Property CommandText As String = ""
         Public Property Connection As OracleConnection
@@ -100,9 +94,6 @@ Namespace Oracle.DataAccess.Client
                 Return cmd.ExecuteNonQuery()
             End Using
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     ''' <summary>Bind values by name; the SQL names them as :NAME, as Oracle does.</summary>
