@@ -12,7 +12,12 @@ if [ ${#need[@]} -gt 0 ]; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq "${need[@]}" >/dev/null
 fi
-pg_ctlcluster 15 main start 2>/dev/null || true
+if ! pg_lsclusters -h 15 main | grep -q online; then
+  # a server that no longer runs may have left its socket lock; PostgreSQL refuses to start
+  # when the PID in it now belongs to another process
+  rm -f /var/run/postgresql/.s.PGSQL.5432 /var/run/postgresql/.s.PGSQL.5432.lock
+  pg_ctlcluster 15 main start
+fi
 psql_() { su postgres -c "psql -q -v ON_ERROR_STOP=1 $*"; }
 psql_ "-c \"DROP DATABASE IF EXISTS frmdd\""
 psql_ "-c \"DROP ROLE IF EXISTS frmdd\""
