@@ -186,7 +186,7 @@ Public Class DialogJobTests
     Public Sub CancelBetweenTwoKindsStopsBeforeTheSecond()
         Dialog.Clear()
         ' Enough sales that kind 23 outlasts a tick; the return row of kind 24 is never read.
-        Dialog.Exec("INSERT INTO URTZM (KAISYA, DELDATE, KUBN, MKUBN, TENPO, KOSU) SELECT 1, 0, 1, 0, 1, 1 FROM generate_series(1, 500000)",
+        Dialog.Exec("INSERT INTO URTZM (KAISYA, DELDATE, KUBN, MKUBN, TENPO, KOSU) SELECT 1, 0, 1, 0, 1, 1 FROM generate_series(1, 1500000)",
                     "INSERT INTO URTZM (KAISYA, DELDATE, KUBN, MKUBN, TENPO, KOSU) VALUES (1, 0, 2, 0, 1, 7)")
         Dim lngLog As Long = If(File.Exists(Dialog.LogFile), New FileInfo(Dialog.LogFile).Length, 0)
         Dim blnClicked As Boolean = False
@@ -209,7 +209,7 @@ Public Class DialogJobTests
         Dim strLog As String = ReadFrom(lngLog)
         Assert.Contains("ユーザーキャンセルされました。", strLog)
         Assert.DoesNotContain("URI_H_KOSU", strLog)
-        Assert.Equal({"GTENPO=1,URI_KOSU=500000,URI_H_KOSU=0"}, Dialog.Rows(frm.gudtOutTable_1))
+        Assert.Equal({"GTENPO=1,URI_KOSU=1500000,URI_H_KOSU=0"}, Dialog.Rows(frm.gudtOutTable_1))
     End Sub
 
     <Fact>
