@@ -21,24 +21,22 @@ Partial Public Class mFrm集計明細会社DD
 
             inti = mintGroup(i)
 
-            ' The first key opens the GROUP BY clause and gets no leading comma. Every later key
-            ' adds a separating comma to the head.
-            If i = 0 Then
-                Me.mstrSQL_Group = Me.mstrSQL_Group & " GROUP BY  "
-            Else
+            ' The first key gets no leading comma. Every later key adds a separating comma to the
+            ' head.
+            If i > 0 Then
                 Me.mstrSQL_Head = Me.mstrSQL_Head & " , "
-
-                Select Case inti
-                    ' These codes put only a constant column in the head and add nothing to GROUP
-                    ' BY. They take no separating comma there, so no empty item appears between
-                    ' commas.
-                    Case 2, 12, 13, 17, 18, 20, 21, 22, 23, 24, 25, 40, 44, 45, 47, 48, 49, 50
-                        'NULL挿入用のスキップ
-                    Case Else
-                        Me.mstrSQL_Group = Me.mstrSQL_Group & " , "
-                End Select
-
             End If
+
+            Select Case inti
+                ' These codes put only a constant column in the head and add nothing to GROUP
+                ' BY. They take no separating comma there, so no empty item appears between
+                ' commas.
+                Case 2, 12, 13, 17, 18, 20, 21, 22, 23, 24, 25, 38, 39, 40, 44, 45, 47, 48, 49, 50
+                    'NULL挿入用のスキップ
+                Case Else
+                    ' The first key with an expression opens GROUP BY; each later one adds a comma.
+                    If Me.mstrSQL_Group = "" Then Me.mstrSQL_Group = " GROUP BY  " Else Me.mstrSQL_Group = Me.mstrSQL_Group & " , "
+            End Select
 
             Select Case inti
                 Case 1  '納品日
@@ -229,6 +227,9 @@ Partial Public Class mFrm集計明細会社DD
                     If Me.blnTable(8) = False Then
                         Call subATEN_ADD()
                     End If
+
+                Case 38, 39, 40, 44, 45
+                    Me.mstrSQL_Head = Me.mstrSQL_Head & " 0 AS  " & Me.mstr基本(inti)
 
                 Case 46 '会社
                     Me.mstrSQL_Head = Me.mstrSQL_Head & " NVL(A.KAISYA,0  ) AS " & Me.mstr基本(inti)

@@ -10,22 +10,18 @@ Partial Public Class mFrm集計明細会社DD
         Dim intCols As Integer
         Dim int基本 As Integer
         ' The upper bound is inclusive, so mintGroup needs mintGROUP_Max + 1 entries. The first
-        ' entry opens the GROUP BY and takes no leading comma in the head.
+        ' entry takes no leading comma in the head.
         For intCols = 0 To mintGROUP_Max
             int基本 = mintGroup(intCols)
-            If intCols = 0 Then
-                mstrSQL_Group &= " GROUP BY  "
-            Else
-                mstrSQL_Head &= " , "
-                ' Codes in this list write a constant column with no GROUP BY term, so no comma is
-                ' added to the group list for them. Any code that adds a group term must stay out
-                ' of this list.
-                Select Case int基本
-                    Case 2, 12, 13, 17, 18, 20, 21, 22, 23, 24, 25, 38, 39, 40, 41, 42, 43, 44, 45, 47, 48, 49, 50
-                    Case Else
-                        mstrSQL_Group &= " , "
-                End Select
-            End If
+            If intCols > 0 Then mstrSQL_Head &= " , "
+            ' Codes in this list write a constant column with no GROUP BY term, so no comma is
+            ' added to the group list for them. Any code that adds a group term must stay out
+            ' of this list. The first group term opens GROUP BY.
+            Select Case int基本
+                Case 2, 12, 13, 17, 18, 20, 21, 22, 23, 24, 25, 38, 39, 40, 41, 42, 43, 44, 45, 47, 48, 49, 50
+                Case Else
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group &= " , "
+            End Select
             Select Case int基本
                 ' Selecting NVL(A.DDATE, 0) while grouping on A.DDATE is valid in Oracle, because
                 ' the NVL is applied to a grouped column.
@@ -99,6 +95,7 @@ Partial Public Class mFrm集計明細会社DD
                     If blnTable(7) = False Then subTENPO_ADD()                             'leftJoinの必要なし
                 Case 37 : mstrSQL_Head &= " NVL(I.GYOUTAICD,  0 ) AS " & mstr基本(int基本) : mstrSQL_Group &= " NVL(I.GYOUTAICD,0) "         '業態コード
                     If blnTable(7) = False Then subTENPO_ADD()
+                Case 38 To 45 : mstrSQL_Head &= " 0 AS  " & mstr基本(int基本)
                 Case 46                                                                                                   '取引先
                     mstrSQL_Head &= " NVL(A.KAISYA,0  ) AS " & mstr基本(int基本) : mstrSQL_Group &= " A.KAISYA "
             End Select

@@ -21,25 +21,22 @@ Partial Public Class mFrm集計明細会社DD
         For i = 0 To mintGROUP_Max
             j = mintGroup(i)
 
-            ' Only the first item opens the GROUP BY clause and adds no leading comma to the
-            ' select list.
-            If i = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            ' Only the first item adds no leading comma to the select list.
+            If i > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
-
-                Select Case j
-                    ' These items only select a literal 0 and add nothing to GROUP BY, so the
-                    ' group comma is skipped for them. Example: mintGroup = {1, 20, 3} gives a
-                    ' select list with two commas but "GROUP BY A.SDATE , A.TENPO" with one. This
-                    ' list must match the cases below that add no group expression.
-                    Case 12, 13, 18, 20 To 25, 30 To 31, 38 To 45, 47 To 50
-                        GoTo Next_INDEX
-                End Select
-
-                mstrSQL_Group = mstrSQL_Group & " , "
-
             End If
+
+            Select Case j
+                ' These items only select a literal 0 and add nothing to GROUP BY, so the
+                ' group comma is skipped for them. Example: mintGroup = {1, 20, 3} gives a
+                ' select list with two commas but "GROUP BY A.SDATE , A.TENPO" with one. This
+                ' list must match the cases below that add no group expression.
+                Case 12, 13, 18, 20 To 25, 30 To 31, 38 To 45, 47 To 50
+                    GoTo Next_INDEX
+            End Select
+
+            ' The first item with a group expression opens the GROUP BY clause.
+            If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
 
 ' Reached by every item, whether or not a group comma was added.
 Next_INDEX:

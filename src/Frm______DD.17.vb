@@ -16,21 +16,18 @@ Partial Public Class mFrm集計明細会社DD
         For i = 0 To mintGROUP_Max
             iGroupNo = mintGroup(i)
 
-            ' The first key opens the GROUP BY clause and gets no leading comma in the select
-            ' list.
-            If i = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            ' The first key gets no leading comma in the select list.
+            If i > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
-                Select Case iGroupNo
-                    ' These keys never add a GROUP BY column, so they get no comma there. The
-                    ' comma is written before the next grouped key instead, so keys 1, 12, 3 give
-                    ' "GROUP BY A.SDATE , A.TENPO".
-                    Case 12, 13, 18, 20, 21, 22, 23, 24, 25, 30, 31, 38, 39, 40, 41, 42, 43, 44, 45, 47, 48, 49, 50
-                    Case Else
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                End Select
             End If
+            Select Case iGroupNo
+                ' These keys never add a GROUP BY column, so they get no comma there. The
+                ' comma is written before the next grouped key instead, so keys 1, 12, 3 give
+                ' "GROUP BY A.SDATE , A.TENPO", and the first grouped key opens the clause.
+                Case 12, 13, 18, 20, 21, 22, 23, 24, 25, 30, 31, 38, 39, 40, 41, 42, 43, 44, 45, 47, 48, 49, 50
+                Case Else
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+            End Select
 
             Select Case iGroupNo
                 Case 1
@@ -112,6 +109,7 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Head = mstrSQL_Head & " NVL(A.HTNO,  0 ) AS " & mstr基本(iGroupNo)
                     mstrSQL_Group = mstrSQL_Group & " A.HTNO "
                 Case 18
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(iGroupNo)
                 Case 19
                     mstrSQL_Head = mstrSQL_Head & " NVL(D.ITAK,  0 ) AS " & mstr基本(iGroupNo)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.ITAK,0) "
@@ -178,6 +176,8 @@ Partial Public Class mFrm集計明細会社DD
                     If blnTable(7) = False Then
                         subTENPO_ADD()
                     End If
+                Case 38 To 45
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(iGroupNo)
                 Case 46
                     mstrSQL_Head = mstrSQL_Head & " NVL(A.KAISYA,0  ) AS " & mstr基本(iGroupNo)
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "

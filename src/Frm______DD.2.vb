@@ -14,24 +14,21 @@ Partial Public Class mFrm集計明細会社DD
 
         For intcnt = 0 To mintGROUP_Max
             intCode = mintGroup(intcnt)
-            ' The first key starts the GROUP BY clause and gets no leading comma in either
-            ' list. Every later key adds a comma to the select list.
-            If intcnt = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            ' The first key gets no leading comma in the select list. Every later key adds one.
+            If intcnt > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
-                Select Case intCode
-                    ' These codes put only a constant or nothing in the select list, so no
-                    ' comma goes into GROUP BY for them. A new code that adds a GROUP BY
-                    ' expression must stay out of this list, and a new constant code must be
-                    ' added to it.
-                    Case 2, 12, 13, 17, 20, 21, 22, 23, 24, 25, 31, 38, 39, 40, 41, 42, 43, 44, 45, _
-                         47, 48, 49, 50
-
-                    Case Else
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                End Select
             End If
+            Select Case intCode
+                ' These codes put only a constant or nothing in the select list, so nothing
+                ' goes into GROUP BY for them. A new code that adds a GROUP BY expression must
+                ' stay out of this list, and a new constant code must be added to it.
+                Case 2, 12, 13, 17, 18, 20, 21, 22, 23, 24, 25, 31, 38, 39, 40, 41, 42, 43, 44, 45, _
+                     47, 48, 49, 50
+
+                Case Else
+                    ' The first key with an expression opens GROUP BY; each later one adds a comma.
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+            End Select
             Select Case intCode
                 Case 1
                     ' Only 0 picks NDATE. Any other value of gintH_Type groups on NDATE1.
@@ -115,6 +112,7 @@ Partial Public Class mFrm集計明細会社DD
                 Case 17     '異動コード
                     mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intCode)
                 Case 18     '業態計
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intCode)
                 Case 19     '品名取込コード
                     mstrSQL_Head = mstrSQL_Head & " NVL(D.ITAK,  0 ) AS " & mstr基本(intCode)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.ITAK , 0) "
@@ -175,13 +173,21 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Group = mstrSQL_Group & " NVL(I.GYOUTAICD,0) "
                     If blnTable(7) = True Then Else Call subTENPO_ADD()
                 Case 38
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intCode)
                 Case 39
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intCode)
                 Case 40
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intCode)
                 Case 41
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intCode)
                 Case 42
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intCode)
                 Case 43
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intCode)
                 Case 44
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intCode)
                 Case 45
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intCode)
                 Case 46
                     mstrSQL_Head = mstrSQL_Head & " NVL(A.KAISYA,0  ) AS " & mstr基本(intCode)
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "

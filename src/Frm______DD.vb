@@ -313,22 +313,19 @@ Partial Public Class mFrm集計明細会社DD
         Dim int項目 As Integer
         Dim int種類 As Integer
 
-        ' Runs from 0 through mintGROUP_Max inclusive; entry 0 opens GROUP BY, and later entries
-        ' are prefixed with a comma.
+        ' Runs from 0 through mintGROUP_Max inclusive; entries after 0 are prefixed with a comma.
         For int項目 = 0 To mintGROUP_Max
             int種類 = mintGroup(int項目)
-            If int項目 = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            If int項目 > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
-                Select Case int種類
-                    ' Only these types write a GROUP BY column, so only they get a separator
-                    ' there.
-                    Case 1, 3, 36, 37, 46
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                End Select
-
             End If
+            Select Case int種類
+                ' Only these types write a GROUP BY column, so only they get a separator
+                ' there; the first of them opens GROUP BY.
+                Case 1, 3, 36, 37, 46
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+            End Select
+
             Select Case int種類
                 Case 1
                     mstrSQL_Head = mstrSQL_Head & " NVL(A.YMD,  0 ) AS  " & mstr基本(int種類)
@@ -349,6 +346,9 @@ Partial Public Class mFrm集計明細会社DD
                 Case 46
                     mstrSQL_Head = mstrSQL_Head & " NVL(A.KAISYA,0  ) AS " & mstr基本(int種類)
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "
+                Case Else
+                    ' EIGYO has no column for the other keys; a constant keeps their place.
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(int種類)
             End Select
         Next
     End Sub

@@ -137,19 +137,18 @@ Partial Public Class mFrm集計明細会社DD
 
             intGROUP = mintGroup(i)
 
-            If i = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            If i > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " ,"
-                Select Case intGROUP
-                    ' These are the codes whose Case below adds no GROUP BY column, along with
-                    ' codes above 37, which have no Case. Skipping the comma for them keeps one
-                    ' comma per column. This list and the empty Cases must change together.
-                    Case 2, C_顧客, C_客層, C_端末番号, C_時間帯, 20, 21, 22, 23, 24, 25, Is > 37
-                    Case Else
-                        mstrSQL_Group = mstrSQL_Group & " ,"
-                End Select
             End If
+            Select Case intGROUP
+                ' These are the codes whose Case below adds only a constant column and no GROUP
+                ' BY column. Skipping the comma for them keeps one comma per column, and the
+                ' first grouped code opens GROUP BY. This list and the constant Cases must
+                ' change together.
+                Case 2, C_顧客, C_客層, C_端末番号, C_時間帯, 20, 21, 22, 23, 24, 25, Is > 37
+                Case Else
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " ,"
+            End Select
 
             Select Case intGROUP
                 Case 1
@@ -159,6 +158,7 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Group = mstrSQL_Group & " T.TDATE "
 
                 Case 2
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
 
                 Case 3
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.TTENPO,  0 ) AS " & mstr基本(intGROUP)
@@ -197,8 +197,10 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Group = mstrSQL_Group & " T.TTANTO "
 
                 Case 12
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
 
                 Case 13
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
 
                 Case 14
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.TSYUKYU,  0 ) AS " & mstr基本(intGROUP)
@@ -213,23 +215,31 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Group = mstrSQL_Group & " NVL(T.TTANA,0) "
 
                 Case 17
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
 
                 Case 18
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
 
                 Case 19
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.TITAKU,  0 ) AS " & mstr基本(intGROUP)
                     mstrSQL_Group = mstrSQL_Group & " NVL(T.TITAKU,0) "
 
                 Case 20
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
 
                 Case 21
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
 
                 Case 22
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
 
                 Case 23
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
 
                 Case 24
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
                 Case 25
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
 
                 Case 26
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.THINBAN,' ' ) AS " & mstr基本(intGROUP)
@@ -278,6 +288,8 @@ Partial Public Class mFrm集計明細会社DD
                 Case 37
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.TTENGYO,  0 ) AS " & mstr基本(intGROUP)
                     mstrSQL_Group = mstrSQL_Group & " NVL(T.TTENGYO,0) "
+                Case Else
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intGROUP)
             End Select
 
         Next

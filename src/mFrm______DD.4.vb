@@ -110,19 +110,17 @@ Partial Public Class mFrm集計明細会社DD
         Dim intCell As Integer
         Dim int明細項目値 As Integer
         ' The loop includes mintGROUP_Max, so mintGroup needs mintGROUP_Max + 1 entries. Entry 0
-        ' opens GROUP BY and takes no leading comma in either list.
+        ' takes no leading comma in the select list.
         For intCell = 0 To mintGROUP_Max
             int明細項目値 = mintGroup(intCell)
-            If intCell = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            If intCell > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " ,"
-                ' Codes 17 and above 37 write no GROUP BY term, so they skip the comma there. The
-                ' select list still gets a comma for every item after the first.
-                If int明細項目値 = C_端末番号 Or int明細項目値 > 37 Then
-                Else
-                    mstrSQL_Group = mstrSQL_Group & " ,"
-                End If
+            End If
+            ' Codes 17 and above 37 write no GROUP BY term, so they skip the comma there. The
+            ' first code with a term opens GROUP BY.
+            If int明細項目値 = C_端末番号 Or int明細項目値 > 37 Then
+            Else
+                If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " ,"
             End If
             ' Aliases here use mstr基本 as it stands. The inner query uses the same name with G
             ' turned into T, so the T.<column> read here must equal that replaced name.
@@ -175,9 +173,9 @@ Partial Public Class mFrm集計明細会社DD
                 Case 16
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.TTANA,  0 ) AS " & mstr基本(int明細項目値)
                     mstrSQL_Group = mstrSQL_Group & " NVL(T.TTANA,0) "
-                ' The terminal code adds no outer column; the inner select emits a constant 0 for
-                ' it.
+                ' The terminal code is not grouped; the inner select emits a constant 0 for it.
                 Case 17 '端末
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(int明細項目値)
                 Case 18
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.TTZONE,  0 ) AS " & mstr基本(int明細項目値)
                     mstrSQL_Group = mstrSQL_Group & " NVL(T.TTZONE,0) "
@@ -239,6 +237,7 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Head = mstrSQL_Head & " NVL(T.TTENGYO,  0 ) AS " & mstr基本(int明細項目値)
                     mstrSQL_Group = mstrSQL_Group & " NVL(T.TTENGYO,0) "
                 Case Else
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(int明細項目値)
             End Select
         Next intCell
 

@@ -206,26 +206,22 @@ Partial Public Class mFrm集計明細会社DD
 			int番号 = mintGroup(int基本カウント)
 
 			'初回
-			If int基本カウント = 0 Then
-				' The first item writes the GROUP BY keyword instead of a comma, so mintGroup(0)
-				' must be an item that adds a group term; otherwise the next item leaves "GROUP BY
-				' ," in the text. The select list gets no comma here either, so this column
-				' directly follows the hint text already in the head.
-				mstrSQL_Group = mstrSQL_Group + " GROUP BY  "
-			Else    '2回目以降
+			' The first item gets no comma in the select list, so its column directly follows
+			' the hint text already in the head.
+			If int基本カウント > 0 Then    '2回目以降
 				mstrSQL_Head = mstrSQL_Head + " , "
-
-				Select Case int番号
-					' These item numbers add no GROUP BY term (17 and 31 select a constant 0, the
-					' others have no branch below), so no separator is written to the GROUP BY
-					' list for them. A new item that adds a group term must stay out of this list,
-					' and one that adds none must be put in it, or the clause gets a stray or
-					' missing comma.
-					Case 17, 31, 38, 39, 40, 41, 42, 43, 44, 45, 47, 48, 49, 50
-					Case Else
-						mstrSQL_Group = mstrSQL_Group + " , "
-				End Select
 			End If
+
+			Select Case int番号
+				' These item numbers add no GROUP BY term (they select a constant 0), so no
+				' separator is written to the GROUP BY list for them. A new item that adds a
+				' group term must stay out of this list, and one that adds none must be put in
+				' it, or the clause gets a stray or missing comma. The first item with a term
+				' writes the GROUP BY keyword instead of a comma.
+				Case 17, 31, 38, 39, 40, 41, 42, 43, 44, 45, 47, 48, 49, 50
+				Case Else
+					If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group + " , "
+			End Select
 
 			'￭ 項目・マスター結合をチェック
 			Select Case int番号
@@ -446,6 +442,10 @@ Partial Public Class mFrm集計明細会社DD
                     If blnTable(7) = False Then
                         Call subTENPO_ADD()
                     End If
+
+				Case 38 To 45
+
+					mstrSQL_Head = mstrSQL_Head + " 0 AS  " + mstr基本(int番号)
 
 				Case 46    '会社CD
 

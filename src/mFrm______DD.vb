@@ -73,21 +73,18 @@ Partial Public Class mFrm集計明細会社DD
         Dim j As Integer
 
         ' Keys are read from index 0 through mintGROUP_Max inclusive, so mintGroup needs at least
-        ' mintGROUP_Max + 1 entries. The first key opens GROUP BY and gets no leading comma in the
-        ' select list.
+        ' mintGROUP_Max + 1 entries. The first key gets no leading comma in the select list.
         For i = 0 To mintGROUP_Max
             j = CInt(mintGroup(i))
-            If i = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            If i > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
-                ' Only codes 1, 3, 36, 37, 40 and 46 write a GROUP BY expression, so only they get
-                ' a separator there.
-                Select Case j
-                    Case 1, 3, 36, 37, 40, 46 '店舗
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                End Select
             End If
+            ' Only codes 1, 3, 36, 37, 40 and 46 write a GROUP BY expression, so only they get
+            ' a separator there; the first of them opens GROUP BY.
+            Select Case j
+                Case 1, 3, 36, 37, 40, 46 '店舗
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+            End Select
             Select Case j
                 Case 1
                     mstrSQL_Head = mstrSQL_Head & " NVL(A.DDATE,  0 ) AS  " & mstr基本(j)
@@ -118,6 +115,9 @@ Partial Public Class mFrm集計明細会社DD
                 Case 46
                     mstrSQL_Head = mstrSQL_Head & " NVL(A.KAISYA,0  ) AS " & mstr基本(j)
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "
+                Case Else
+                    ' Expenses have no column for the other keys; a constant keeps their place.
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(j)
             End Select
         Next
     End Sub

@@ -106,24 +106,20 @@ Partial Public Class mFrm集計明細会社DD
             intKMF項目 = mintGroup(intBase)
 
             'FROM Add
-            If intBase = 0 Then
-                ' The first entry opens GROUP BY; later entries put their comma in front of their
-                ' own column.
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-
-            Else
+            ' Later entries put their comma in front of their own column.
+            If intBase > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
-                Select Case intKMF項目
-                    ' These two lists must match the codes below that append to mstrSQL_Group, or
-                    ' GROUP BY gets a stray or missing comma.
-                    Case 1, 3, 4, 5, 6, 7, 8, 9, 10, 14, 15, 16, 19, 20, 26, 27
-                        '14：ROSUQ 15:REPO 16:TANABAN　20:SAIZKUBN 26:HINBAN 
-                        '27:COLONO 28:SIZENO 29:KISETU
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                    Case 28, 29, 30, 32, 33, 34, 35, 36, 37, 46
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                End Select
             End If
+            Select Case intKMF項目
+                ' These two lists must match the codes below that append to mstrSQL_Group, or
+                ' GROUP BY gets a stray or missing comma. The first of them opens GROUP BY.
+                Case 1, 3, 4, 5, 6, 7, 8, 9, 10, 14, 15, 16, 19, 26, 27
+                    '14：ROSUQ 15:REPO 16:TANABAN　26:HINBAN
+                    '27:COLONO 28:SIZENO 29:KISETU
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+                Case 28, 29, 30, 32, 33, 34, 35, 36, 37, 46
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+            End Select
 
             Select Case intKMF項目
                 Case 1 '伝票日付
@@ -289,6 +285,8 @@ Partial Public Class mFrm集計明細会社DD
                     If blnTable(7) = False Then
                         Call subTENPO_ADD()
                     End If
+                Case 38 To 45
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(intKMF項目)
                 Case 46
                     mstrSQL_Head = mstrSQL_Head & " NVL(A.KAISYA,0  ) AS " & mstr基本(intKMF項目)
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "

@@ -156,7 +156,8 @@ Partial Public Class mFrm集計明細会社DD
             End Select
         Next
 
-        mstrHAVING_Yosan = mstrHAVING_Yosan & " )"
+        ' With no amount item flagged there is no condition, so no HAVING clause is written.
+        If intCnt = 0 Then mstrHAVING_Yosan = "" Else mstrHAVING_Yosan = mstrHAVING_Yosan & " )"
     End Sub
 
 
@@ -180,21 +181,20 @@ Partial Public Class mFrm集計明細会社DD
             AR_i = mintGroup(I)
 
             'GROUP BY文項目設定
-            If I = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            If I > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
-                ' This list must name exactly the item numbers that append to mstrSQL_Group below.
-                ' Items that only emit a constant column get a comma in the select list but none
-                ' in GROUP BY.
-                Select Case AR_i
-                    Case 1, 3, 6, 29
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                    Case 46
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                    Case Else
-                End Select
             End If
+            ' This list must name exactly the item numbers that append to mstrSQL_Group below.
+            ' Items that only emit a constant column get a comma in the select list but none
+            ' in GROUP BY. The first item that appends to mstrSQL_Group opens GROUP BY instead of a
+            ' comma.
+            Select Case AR_i
+                Case 1, 3, 6, 29
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+                Case 46
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+                Case Else
+            End Select
 
             '項目設定
             Select Case AR_i
@@ -311,6 +311,7 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "
 
                 Case Else
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(AR_i) '項目名称
             End Select
 
         Next I
@@ -335,19 +336,18 @@ Partial Public Class mFrm集計明細会社DD
             AR_i = mintGroup(I)
 
             'GROUP BY文項目設定
-            If I = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            If I > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
-                Select Case AR_i
-                    ' Keep in step with the cases below that append to mstrSQL_Group.
-                    Case 1, 3, 7, 29, 31
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                    Case 46
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                    Case Else
-                End Select
             End If
+            ' The first item that appends to mstrSQL_Group opens GROUP BY instead of a comma.
+            Select Case AR_i
+                ' Keep in step with the cases below that append to mstrSQL_Group.
+                Case 1, 3, 7, 29, 31
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+                Case 46
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+                Case Else
+            End Select
 
             '項目設定
             Select Case AR_i
@@ -462,6 +462,7 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "
 
                 Case Else
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(AR_i) '項目名称
             End Select
 
         Next I
@@ -483,19 +484,18 @@ Partial Public Class mFrm集計明細会社DD
             AR_i = mintGroup(I)
 
             'GROUP BY文項目設定
-            If I = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            If I > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
-                Select Case AR_i
-                    ' Keep in step with the cases below that append to mstrSQL_Group.
-                    Case 1, 3, 11, 29
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                    Case 46
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                    Case Else
-                End Select
             End If
+            ' The first item that appends to mstrSQL_Group opens GROUP BY instead of a comma.
+            Select Case AR_i
+                ' Keep in step with the cases below that append to mstrSQL_Group.
+                Case 1, 3, 11, 29
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+                Case 46
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+                Case Else
+            End Select
 
             '項目設定
             Select Case AR_i
@@ -604,6 +604,7 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "
 
                 Case Else
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(AR_i) '項目名称
             End Select
 
         Next I
@@ -626,18 +627,17 @@ Partial Public Class mFrm集計明細会社DD
             AR_i = mintGroup(I)
 
             'GROUP BY文項目設定
-            If I = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            If I > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
-                Select Case AR_i
-                    Case 1, 3, 29, 36, 37
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                    Case 46
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                    Case Else
-                End Select
             End If
+            ' The first item that appends to mstrSQL_Group opens GROUP BY instead of a comma.
+            Select Case AR_i
+                Case 1, 3, 29, 36, 37
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+                Case 46
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+                Case Else
+            End Select
 
             '項目設定
             Select Case AR_i
@@ -777,6 +777,7 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "
 
                 Case Else
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(AR_i) '項目名称
             End Select
 
         Next I
@@ -799,18 +800,17 @@ Partial Public Class mFrm集計明細会社DD
             AR_i = mintGroup(I)
 
             'GROUP BY文項目設定
-            If I = 0 Then
-                mstrSQL_Group = mstrSQL_Group & " GROUP BY  "
-            Else
+            If I > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
-                Select Case AR_i
-                    Case 1, 3, 29, 34
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                    Case 46
-                        mstrSQL_Group = mstrSQL_Group & " , "
-                    Case Else
-                End Select
             End If
+            ' The first item that appends to mstrSQL_Group opens GROUP BY instead of a comma.
+            Select Case AR_i
+                Case 1, 3, 29, 34
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+                Case 46
+                    If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
+                Case Else
+            End Select
 
             '項目設定
             Select Case AR_i
@@ -925,6 +925,7 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "
 
                 Case Else
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(AR_i) '項目名称
             End Select
 
         Next I

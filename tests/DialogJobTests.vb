@@ -139,6 +139,27 @@ Public Class DialogJobTests
     End Sub
 
     <Fact>
+    Public Sub KeysAKindHasNoColumnForSelect0AndTheFirstKeyWithATermOpensGroupBy()
+        Dialog.Clear()
+        ' One row of store 1 for each builder. Key 38 is a column of no kind, 41 (other store)
+        ' only of movements, 20 (register) only of sales, 18 (time zone) neither of stocktakes
+        ' nor of orders; item 1 alone gives the budget no amount to keep groups by, and expenses
+        ' no sum.
+        Dialog.Exec("INSERT INTO ZAITZ (KAISYA,TENPO,S_DATE,DELDATE,MKUBN,TAKOSU,TYKOSU) VALUES (1,1,20260105,0,0,3,2)",
+                    "INSERT INTO SITZM (KAISYA,TENPO,DDATE,KUBN,MKUBN,DELDATE,KOSU) VALUES (1,1,20260105,1,0,0,2)",
+                    "INSERT INTO IDOTZ (KAISYA,TENPO,DDATE,KUBN,MKUBN,DELDATE,KOSU) VALUES (1,1,20260105,1,0,0,3),(1,1,20260105,51,0,0,4)",
+                    Uri("TENPO, DDATE, KOSU", "1, 20260105, 5"),
+                    "INSERT INTO YOSAN (KAISYA,TENPO,CD,YMD,KUBN) VALUES (1,1,0,202601,1)",
+                    "INSERT INTO TNATZ (KAISYA,TENPO,TANA,JAN,SDATE,STIME,KUBN,MKUBN,DELDATE,TNAERR,KOSU) VALUES (1,1,1,1,20260105,0,1,0,0,0,6)",
+                    "INSERT INTO EIGYO (KAISYA,TENPO,YMD,KYAKU1) VALUES (1,1,20260105,7)",
+                    "INSERT INTO HACYU (KAISYA,TENPO,DELDATE,KOSU) VALUES (1,1,0,8)")
+        Assert.Equal({"GNDATE=0,GTENPO=1,GATEN=0,GREGNO=0,ZAI_R_KOSU=1,SIR_KOSU=2,IDO_O_KOSU=3,URI_KOSU=5,YOS_B_KOSU=0," &
+                      "TANA_A_KOSU=6,TANA_L_KOSU=6,EIGYO_KOSU=7,KEIHI_KOSU=0,HACYU_S_KOSU=8"},
+                     Dialog.Rows(Dialog.Run({3, 14, 17, 23, 27, 31, 32, 56, 57, 66}, {38, 3, 41, 20}, {1})))
+        Assert.Equal({"GTZONE=0,GTENPO=1,TANA_L_KOSU=6,HACYU_S_KOSU=8"}, Dialog.Rows(Dialog.Run({32, 66}, {18, 3}, {1})))
+    End Sub
+
+    <Fact>
     Public Sub TotalsAddAndSubtractOtherKindsColumnsOnTheMergedRow()
         Dialog.Clear()
         ' Kind 23 reads KUBN 1 rows, kind 24 (returns) KUBN 2 rows; store 2 has no returns.

@@ -111,6 +111,11 @@ Public Class StockTests
                                    "GTENPO=2,SZAI_TA_KOSU=0,SSIR_B_KOSU=5,SIDO_KOSU=5,SURI_KOSU=5"}
         Assert.Equal(strWant, Dialog.Rows(Dialog.Run({1, 7, 10, 11}, {3}, {1}, Period(Sub(f) f.gblnTanaFlag = True))))
         Assert.Equal(strWant, Dialog.Rows(Dialog.Run({1, 7, 10, 11}, {3}, {1}, Period(Sub(f) f.gblnTanaJanFlag = True))))
+        ' Customer (12) and terminal (17) keys: a constant in the outer select of the TANAKAN
+        ' variants that have no column for them, and no GROUP BY term.
+        Assert.Equal({"GKAYKU=0,GTENPO=1,GHTNO=0,SZAI_TA_KOSU=7,SSIR_B_KOSU=2,SIDO_KOSU=2,SURI_KOSU=2",
+                      "GKAYKU=0,GTENPO=2,GHTNO=0,SZAI_TA_KOSU=0,SSIR_B_KOSU=5,SIDO_KOSU=5,SURI_KOSU=5"},
+                     Dialog.Rows(Dialog.Run({1, 7, 10, 11}, {12, 3, 17}, {1}, Period(Sub(f) f.gblnTanaJanFlag = True))))
     End Sub
 
     <Fact>
