@@ -496,7 +496,9 @@ Partial Public Class mFrm集計明細会社DD
         Catch ex As Exception
             ' On any failure the SQL text is logged and gintRowCo is reset to 0. gblnCancel is
             ' set, which stops the loop in subMain_Syori after this kind, and -1 is returned.
+            ' A reader that was opened is closed, so it does not hold the shared connection.
             Call gobjCommDB.psbログ出力ERR("," & gstrPGMID, mstrSQL, Nothing)
+            If mrdr IsNot Nothing Then mrdr.Close()
             gblnCancel = True
             gintRowCo = 0
             Return -1
