@@ -341,8 +341,10 @@ Partial Public Class mFrm集計明細会社DD
                             Else
                                 If gstrCOLORNMFrom.Trim = "" And gstrCOLORNMTo.Trim = "zzzzzzzzzz" Then
                                 Else
+                                    ' PadRight(1) makes a blank lower bound one space, as subMain_Syori does for HINBAN:
+                                    ' Oracle reads '' as NULL, and BETWEEN NULL matches no row.
                                     mstrSQL_Where = mstrSQL_Where & _
-                                     " AND  A.COLOR  BETWEEN '" & Replace(gstrCOLORNMFrom.Trim, "'", "''") & "' AND '" & Replace(gstrCOLORNMTo.Trim, "'", "''") & "'"
+                                     " AND  A.COLOR  BETWEEN '" & Replace(gstrCOLORNMFrom.Trim.PadRight(1), "'", "''") & "' AND '" & Replace(gstrCOLORNMTo.Trim, "'", "''") & "'"
                                 End If
                             End If
                         Case 33
@@ -355,7 +357,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If gstrSIZENMFrom.Trim = "" And gstrSIZENMTo.Trim = "zzzzzzzzzz" Then
                                 Else
                                     mstrSQL_Where = mstrSQL_Where & _
-                                        " AND  A.SSIZE  BETWEEN '" & Replace(gstrSIZENMFrom.Trim, "'", "''") & "' AND '" & Replace(gstrSIZENMTo.Trim, "'", "''") & "'"
+                                        " AND  A.SSIZE  BETWEEN '" & Replace(gstrSIZENMFrom.Trim.PadRight(1), "'", "''") & "' AND '" & Replace(gstrSIZENMTo.Trim, "'", "''") & "'"
                                 End If
 
                             End If

@@ -361,8 +361,10 @@ Partial Public Class mFrm集計明細会社DD
                                 Else
                                     ' The trimmed values are used here with quotes doubled, as in
                                     ' item 26.
+                                    ' PadRight(1) makes a blank lower bound one space, as subMain_Syori does for HINBAN:
+                                    ' Oracle reads '' as NULL, and BETWEEN NULL matches no row.
                                     mstrSQL_Where = mstrSQL_Where & " AND  A.COLOR  " & _
-                                                            "BETWEEN '" & Replace(gstrCOLORNMFrom.Trim, "'", "''") & "' AND '" & Replace(gstrCOLORNMTo.Trim, "'", "''") & "'"
+                                                            "BETWEEN '" & Replace(gstrCOLORNMFrom.Trim.PadRight(1), "'", "''") & "' AND '" & Replace(gstrCOLORNMTo.Trim, "'", "''") & "'"
                                 End If
                             End If
                         Case 33                                         'サイズ名
@@ -374,7 +376,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If gstrSIZENMFrom.Trim = "" And gstrSIZENMTo.Trim = "zzzzzzzzzz" Then
                                 Else
                                     mstrSQL_Where = mstrSQL_Where & " AND  A.SSIZE  " & _
-                                                            "BETWEEN '" & Replace(gstrSIZENMFrom.Trim, "'", "''") & "' AND '" & Replace(gstrSIZENMTo.Trim, "'", "''") & "'"
+                                                            "BETWEEN '" & Replace(gstrSIZENMFrom.Trim.PadRight(1), "'", "''") & "' AND '" & Replace(gstrSIZENMTo.Trim, "'", "''") & "'"
                                 End If
                             End If
                         Case 34                                         '実綾

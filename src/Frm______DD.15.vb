@@ -296,7 +296,9 @@ Partial Public Class mFrm集計明細会社DD
                                     ' The filter is skipped only when From is empty and To is
                                     ' exactly fifteen z's. A To of fourteen z's still adds
                                     ' BETWEEN, compared by the database's string ordering.
-                                    mstrSQL_Where += " AND  A.HINBAN  BETWEEN '" & gstrHINBANFrom.Trim().Replace("'", "''") & "' AND '" & gstrHINBANTo.Trim().Replace("'", "''") & "'"
+                                    ' PadRight(1) makes a blank lower bound one space, as subMain_Syori does for HINBAN:
+                                    ' Oracle reads '' as NULL, and BETWEEN NULL matches no row.
+                                    mstrSQL_Where += " AND  A.HINBAN  BETWEEN '" & gstrHINBANFrom.Trim().PadRight(1).Replace("'", "''") & "' AND '" & gstrHINBANTo.Trim().Replace("'", "''") & "'"
                                 End If
                             End If
 
@@ -364,7 +366,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If gstrCOLORNMFrom.Trim() = "" And gstrCOLORNMTo.Trim() = "zzzzzzzzzz" Then
 
                                 Else
-                                    mstrSQL_Where += " AND  A.COLOR  BETWEEN '" & gstrCOLORNMFrom.Trim().Replace("'", "''") & "' AND '" & gstrCOLORNMTo.Trim().Replace("'", "''") & "'"
+                                    mstrSQL_Where += " AND  A.COLOR  BETWEEN '" & gstrCOLORNMFrom.Trim().PadRight(1).Replace("'", "''") & "' AND '" & gstrCOLORNMTo.Trim().Replace("'", "''") & "'"
                                 End If
                             End If
 
@@ -378,7 +380,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If gstrSIZENMFrom.Trim() = "" And gstrSIZENMTo.Trim() = "zzzzzzzzzz" Then
 
                                 Else
-                                    mstrSQL_Where += " AND  A.SSIZE  BETWEEN '" & gstrSIZENMFrom.Trim().Replace("'", "''") & "' AND '" & gstrSIZENMTo.Trim().Replace("'", "''") & "'"
+                                    mstrSQL_Where += " AND  A.SSIZE  BETWEEN '" & gstrSIZENMFrom.Trim().PadRight(1).Replace("'", "''") & "' AND '" & gstrSIZENMTo.Trim().Replace("'", "''") & "'"
                                 End If
                             End If
 

@@ -407,7 +407,9 @@ Partial Public Class mFrm集計明細会社DD
                         ' HINBAN.
                         If gstrCOLORNMFrom.Trim = "" And gstrCOLORNMTo.Trim = "zzzzzzzzzz" Then
                         Else
-                            mstrSQL_Where = mstrSQL_Where & " AND  A.COLOR  BETWEEN '" & Replace(gstrCOLORNMFrom.Trim, "'", "''") & "' AND '" & Replace(gstrCOLORNMTo.Trim, "'", "''") & "'"
+                            ' PadRight(1) makes a blank lower bound one space, as subMain_Syori does for HINBAN:
+                            ' Oracle reads '' as NULL, and BETWEEN NULL matches no row.
+                            mstrSQL_Where = mstrSQL_Where & " AND  A.COLOR  BETWEEN '" & Replace(gstrCOLORNMFrom.Trim.PadRight(1), "'", "''") & "' AND '" & Replace(gstrCOLORNMTo.Trim, "'", "''") & "'"
                         End If
                     End If
 
@@ -417,7 +419,7 @@ Partial Public Class mFrm集計明細会社DD
                     Else
                         If gstrSIZENMFrom.Trim = "" And gstrSIZENMTo.Trim = "zzzzzzzzzz" Then
                         Else
-                            mstrSQL_Where = mstrSQL_Where & " AND  A.SSIZE  BETWEEN '" & Replace(gstrSIZENMFrom.Trim, "'", "''") & "' AND '" & Replace(gstrSIZENMTo.Trim, "'", "''") & "'"
+                            mstrSQL_Where = mstrSQL_Where & " AND  A.SSIZE  BETWEEN '" & Replace(gstrSIZENMFrom.Trim.PadRight(1), "'", "''") & "' AND '" & Replace(gstrSIZENMTo.Trim, "'", "''") & "'"
                         End If
                     End If
 

@@ -243,9 +243,11 @@ EXIT_001:
                             ElseIf gstrHINBANFrom.Trim = "" And gstrHINBANTo.Trim = "zzzzzzzzzzzzzzz" Then
                                 '範囲指定
                             Else
+                                ' PadRight(1) makes a blank lower bound one space, as subMain_Syori does for HINBAN:
+                                ' Oracle reads '' as NULL, and BETWEEN NULL matches no row.
                                 mstrSQL_Where = mstrSQL_Where & " AND " & _
                                             " A.HINBAN " & _
-                                                " BETWEEN '" & gstrHINBANFrom.Trim.Replace("'", "''") & "' AND '" & _
+                                                " BETWEEN '" & gstrHINBANFrom.Trim.PadRight(1).Replace("'", "''") & "' AND '" & _
                                                         gstrHINBANTo.Trim.Replace("'", "''") & "'"
                                 '--end--
                             End If
@@ -296,7 +298,7 @@ EXIT_001:
                             Else
                                 mstrSQL_Where = mstrSQL_Where & " AND " & _
                                             " A.COLOR " & _
-                                                " BETWEEN '" & gstrCOLORNMFrom.Trim.Replace("'", "''") & "' AND '" & _
+                                                " BETWEEN '" & gstrCOLORNMFrom.Trim.PadRight(1).Replace("'", "''") & "' AND '" & _
                                                         gstrCOLORNMTo.Trim.Replace("'", "''") & "'"
                                 '--end--
                             End If
@@ -310,7 +312,7 @@ EXIT_001:
                             Else
                                 mstrSQL_Where = mstrSQL_Where & " AND " & _
                                             " A.SSIZE " & _
-                                                " BETWEEN '" & gstrSIZENMFrom.Trim.Replace("'", "''") & "' AND '" & _
+                                                " BETWEEN '" & gstrSIZENMFrom.Trim.PadRight(1).Replace("'", "''") & "' AND '" & _
                                                         gstrSIZENMTo.Trim.Replace("'", "''") & "'"
                                 '--end--
                             End If

@@ -303,8 +303,10 @@ Partial Public Class mFrm集計明細会社DD
                             If gstrHINBANFrom.Trim = "" And gstrHINBANTo.Trim = "zzzzzzzzzzzzzzz" Then
                                 '// 何もしない
                             Else
+                                ' PadRight(1) makes a blank lower bound one space, as subMain_Syori does for HINBAN:
+                                ' Oracle reads '' as NULL, and BETWEEN NULL matches no row.
                                 mstrSQL_Where = mstrSQL_Where _
-                                                    & " AND  A.HINBAN  BETWEEN '" & gstrHINBANFrom.Trim.Replace("'", "''") _
+                                                    & " AND  A.HINBAN  BETWEEN '" & gstrHINBANFrom.Trim.PadRight(1).Replace("'", "''") _
                                                     & "' AND '" & gstrHINBANTo.Trim.Replace("'", "''") & "'"
                             End If
                         End If
@@ -382,7 +384,7 @@ Partial Public Class mFrm集計明細会社DD
                             If gstrCOLORNMFrom.Trim = "" And gstrCOLORNMTo.Trim = "zzzzzzzzzz" Then
                                 '// 何もしない
                             Else
-                                mstrSQL_Where = mstrSQL_Where & " AND  A.COLOR  BETWEEN '" & gstrCOLORNMFrom.Trim.Replace("'", "''") _
+                                mstrSQL_Where = mstrSQL_Where & " AND  A.COLOR  BETWEEN '" & gstrCOLORNMFrom.Trim.PadRight(1).Replace("'", "''") _
                                                               & "' AND '" & gstrCOLORNMTo.Trim.Replace("'", "''") & "'"
                             End If
                         End If
@@ -396,7 +398,7 @@ Partial Public Class mFrm集計明細会社DD
                             If gstrSIZENMFrom.Trim = "" And gstrSIZENMTo.Trim = "zzzzzzzzzz" Then
                                 '// 何もしない
                             Else
-                                mstrSQL_Where = mstrSQL_Where & " AND  A.SSIZE  BETWEEN '" & gstrSIZENMFrom.Trim.Replace("'", "''") _
+                                mstrSQL_Where = mstrSQL_Where & " AND  A.SSIZE  BETWEEN '" & gstrSIZENMFrom.Trim.PadRight(1).Replace("'", "''") _
                                                               & "' AND '" & gstrSIZENMTo.Trim.Replace("'", "''") & "'"
                             End If
                         End If
