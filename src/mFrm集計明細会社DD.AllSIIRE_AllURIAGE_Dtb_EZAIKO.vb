@@ -4,20 +4,12 @@ Option Explicit On
 Partial Public Class mFrm集計明細会社DD
     Inherits System.Windows.Forms.Form
 
-    '【画面呼出し時のパラメータ】
 
-    '項目数退避
     Private Const C_予５ As Integer = 19
     ''' <summary>
     ''' This is the highest acquisition index, and the gPara取得 and mstr取得 arrays are read up to it.
     ''' </summary>
     Private Const C_取得 As Integer = 70
-
-
-    '集計用データテーブル
-
-
-    '作成したSQL請求書データの退避
 
     ''' <summary>
     ''' Adds purchase aggregates to the select list for each chosen detail 1 to 20. Details with no
@@ -26,55 +18,55 @@ Partial Public Class mFrm集計明細会社DD
     Private Sub subAllSIIRE_Item(ByVal int取得 As Integer)
 
         Dim int明細 As Integer
-        Dim itemTenmei As String
+        Dim str取得明細 As String
         Dim str取得 As String
 
         str取得 = mstr取得(int取得)
 
-        For int明細 = 1 To 20
+        For int明細 = 1 To C_明細
             If gPara明細(int明細).blnGetFlag = True Then
                 ' The alias is built the same way as the DataTable column name in subDtb_Item, so
                 ' each query column lines up with its table column by name.
-                itemTenmei = str取得 & mstr明細(int明細)
+                str取得明細 = str取得 & mstr明細(int明細)
                 Select Case int明細
                     Case 1
 
                         '     0)数
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " ,SUM(NVL(A.KOSU   ,0 )) AS " & itemTenmei
+                                     & " ,SUM(NVL(A.KOSU   ,0 )) AS " & str取得明細
 
                     Case 2
                         '     1)金額(大計)
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " ,SUM(NVL(A.DKEI   ,0 )) AS " & itemTenmei
+                                     & " ,SUM(NVL(A.DKEI   ,0 )) AS " & str取得明細
 
                     Case 3
                         '     2)売上高(小計)
                         mstrSQL_Item = mstrSQL_Item _
-                                         & " ,SUM(NVL(A.UKEI   ,0 )) AS " & itemTenmei
+                                         & " ,SUM(NVL(A.UKEI   ,0 )) AS " & str取得明細
 
                     Case 9
 
                         '     8)仕入日範囲（開始）
                         mstrSQL_Item = mstrSQL_Item _
-                                    & " ,MIN(NVL(A.HSDATE ,0 )) AS " & itemTenmei
+                                    & " ,MIN(NVL(A.HSDATE ,0 )) AS " & str取得明細
 
                         '     9)仕入日範囲（終了）
                     Case 10
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " ,MAX(NVL(A.HSDATE ,0 )) AS " & itemTenmei
+                                     & " ,MAX(NVL(A.HSDATE ,0 )) AS " & str取得明細
 
 
                     Case 14
                         '   13)一般仕入高//金額
                         mstrSQL_Item = mstrSQL_Item _
-                               & " ,SUM(NVL(A.DKEIS   ,0 )) AS " & itemTenmei
+                               & " ,SUM(NVL(A.DKEIS   ,0 )) AS " & str取得明細
 
 
                     Case 15
                         '   14)一般仕入高//売上高
                         mstrSQL_Item = mstrSQL_Item _
-                            & " ,SUM(NVL(A.UKEIS   ,0 )) AS " & itemTenmei
+                            & " ,SUM(NVL(A.UKEIS   ,0 )) AS " & str取得明細
 
 
                     ' Detail 19 sits in its own empty Case, so it adds nothing and never reaches
@@ -84,7 +76,7 @@ Partial Public Class mFrm集計明細会社DD
                     Case 18
                         ''件数の項目を追加する
                         mstrSQL_Item = mstrSQL_Item _
-                                    & " ,COUNT(*) AS " & itemTenmei
+                                    & " ,COUNT(*) AS " & str取得明細
 
                     Case Else
 
@@ -176,36 +168,36 @@ Partial Public Class mFrm集計明細会社DD
     Private Sub subAllURIAGE_Item(ByVal int取得 As Integer)
 
         Dim int明細 As Integer
-        Dim itemTenmei As String
+        Dim str取得明細 As String
         Dim str取得 As String
 
         str取得 = mstr取得(int取得)
 
-        For int明細 = 1 To 20
+        For int明細 = 1 To C_明細
             If gPara明細(int明細).blnGetFlag = True Then
-                itemTenmei = str取得 & mstr明細(int明細)
+                str取得明細 = str取得 & mstr明細(int明細)
                 Select Case int明細
                     Case 1
 
                         '     0)数
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " ,SUM(NVL(A.KOSU   ,0 )) AS " & itemTenmei
+                                     & " ,SUM(NVL(A.KOSU   ,0 )) AS " & str取得明細
 
                     Case 2
                         '     1)金額(大計)
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " ,SUM(NVL(A.DKEI   ,0 )) AS " & itemTenmei
+                                     & " ,SUM(NVL(A.DKEI   ,0 )) AS " & str取得明細
 
                     Case 3
                         '     2)売上高(小計)
                         mstrSQL_Item = mstrSQL_Item _
-                                         & " ,SUM(NVL(A.UKEI   ,0 )) AS " & itemTenmei
+                                         & " ,SUM(NVL(A.UKEI   ,0 )) AS " & str取得明細
 
 
                     Case 4
                         '     3)売上原価
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " ,SUM(NVL(A.URKEI  ,0 )) AS " & itemTenmei
+                                     & " ,SUM(NVL(A.URKEI  ,0 )) AS " & str取得明細
 
                     ' A Visual Basic Case does not fall through, so detail 5 adds no column here.
                     ' Only Case 6 adds the distinct count.
@@ -218,14 +210,14 @@ Partial Public Class mFrm集計明細会社DD
                                     & "(DECODE(A.KUBN,1, " _
                                     & "(A.JAN)" _
                                     & ")" _
-                                    & ")),0) AS " & itemTenmei
+                                    & ")),0) AS " & str取得明細
 
                     Case 7
                         '     6)粗利額
                         mstrSQL_Item = mstrSQL_Item _
                                      & " ,+SUM(NVL(A.URKEI  ,0 )) "
                         mstrSQL_Item = mstrSQL_Item & "  -SUM(NVL(A.DKEI   ,0 ))" _
-                                     & " AS " & itemTenmei
+                                     & " AS " & str取得明細
 
                     Case 8
                         '     7)粗利率
@@ -233,43 +225,43 @@ Partial Public Class mFrm集計明細会社DD
 
                         '     8)伝票日範囲（開始）
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " ,MIN(NVL(A.DDATE ,0 )) AS " & itemTenmei
+                                     & " ,MIN(NVL(A.DDATE ,0 )) AS " & str取得明細
 
                         '     9)伝票日範囲（終了）
                     Case 10
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " ,MAX(NVL(A.DDATE ,0 )) AS " & itemTenmei
+                                     & " ,MAX(NVL(A.DDATE ,0 )) AS " & str取得明細
 
                     Case 11
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " ,+SUM(NVL(A.NEBK ,0 )) AS " & itemTenmei
+                                     & " ,+SUM(NVL(A.NEBK ,0 )) AS " & str取得明細
 
 
                     Case 12
                         '    12)売上原価
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " ,SUM(NVL(A.URKEIS  ,0 )) AS " & itemTenmei
+                                     & " ,SUM(NVL(A.URKEIS  ,0 )) AS " & str取得明細
 
                     Case 14
                         '   13)一般仕入高//金額
                         mstrSQL_Item = mstrSQL_Item _
-                               & " ,SUM(NVL(A.DKEIS   ,0 )) AS " & itemTenmei
+                               & " ,SUM(NVL(A.DKEIS   ,0 )) AS " & str取得明細
 
 
                     Case 15
                         '   14)一般仕入高//売上高
                         mstrSQL_Item = mstrSQL_Item _
-                            & " ,SUM(NVL(A.UKEIS   ,0 )) AS " & itemTenmei
+                            & " ,SUM(NVL(A.UKEIS   ,0 )) AS " & str取得明細
 
                     Case 16
                         '   14)一般仕入高//売上原価
                         mstrSQL_Item = mstrSQL_Item _
-                            & " ,SUM(NVL(A.URKEIS   ,0 )) AS " & itemTenmei
+                            & " ,SUM(NVL(A.URKEIS   ,0 )) AS " & str取得明細
 
                     Case 18
                         ''件数の項目を追加する
                         mstrSQL_Item = mstrSQL_Item _
-                                    & " ,COUNT(*) AS " & itemTenmei
+                                    & " ,COUNT(*) AS " & str取得明細
 
                     Case 19
                         '   17)予備『５』
@@ -315,7 +307,7 @@ Partial Public Class mFrm集計明細会社DD
         ''ソート項目の追加 2016/02/26
         strSORT = ""
 
-        For int項目 = 1 To 5
+        For int項目 = 1 To C_ソート
             If gParaソート(int項目).blnSort_Flag = True Then
                 strSORT = strSORT & gParaソート(int項目).strSort_Name
                 ' Only intSort_Type 1 sorts descending. Any other value sorts ascending.
@@ -366,32 +358,32 @@ Partial Public Class mFrm集計明細会社DD
 
         Dim int取得 As Integer
         Dim int明細 As Integer
-        Dim itemTenmei As String
+        Dim str取得明細 As String
 
-        ' gPara取得 must hold indexes 1 to C_取得, and gPara明細 must hold indexes 1 to 20.
+        ' gPara取得 must hold indexes 1 to C_取得, and gPara明細 must hold indexes 1 to C_明細.
         For int取得 = 1 To C_取得
 
             If gPara取得(int取得).blnGetFlag = True Then
-                For int明細 = 1 To 20
+                For int明細 = 1 To C_明細
                     If gPara明細(int明細).blnGetFlag = True Then
 
                         ' Details 19 and 20 are text columns that default to "". Every other
                         ' detail is a Decimal that defaults to 0.
                         If (int明細 = 20 Or int明細 = 19) Then
-                            itemTenmei = mstr取得(int取得) & mstr明細(int明細)
-                            mdtb明細.Columns.Add(itemTenmei, GetType(String))
-                            mdtb明細.Columns(itemTenmei).DefaultValue = ""
+                            str取得明細 = mstr取得(int取得) & mstr明細(int明細)
+                            mdtb明細.Columns.Add(str取得明細, GetType(String))
+                            mdtb明細.Columns(str取得明細).DefaultValue = ""
                         Else
 
                             'データテーブルに集計用項目の追加
-                            itemTenmei = mstr取得(int取得) & mstr明細(int明細)
-                            mdtb明細.Columns.Add(itemTenmei, GetType(Decimal))
-                            mdtb明細.Columns(itemTenmei).DefaultValue = 0
+                            str取得明細 = mstr取得(int取得) & mstr明細(int明細)
+                            mdtb明細.Columns.Add(str取得明細, GetType(Decimal))
+                            mdtb明細.Columns(str取得明細).DefaultValue = 0
 
                             ' Items 41 to 49 start with an empty expression so that subDtb_Total
                             ' can build their totals from it.
-                            If int取得 > 40 And int取得 < C_基本 Then
-                                mdtb明細.Columns(itemTenmei).Expression = ""
+                            If int取得 > 40 And int取得 < 50 Then
+                                mdtb明細.Columns(str取得明細).Expression = ""
                             End If
                         End If
 
@@ -419,7 +411,7 @@ Partial Public Class mFrm集計明細会社DD
         Dim int明細 As Integer
         Dim int集計 As Integer
 
-        Dim itemTenmei As String
+        Dim str取得明細 As String
         Dim str集計名 As String
         Dim exp As String      ''データテーブルに作成するカラムで追加した式を保持
 
@@ -427,17 +419,17 @@ Partial Public Class mFrm集計明細会社DD
         For int取得 = 41 To 49
             If gPara取得(int取得).blnGetFlag = True Then
 
-                For int明細 = 1 To 20
+                For int明細 = 1 To C_明細
                     If gPara明細(int明細).blnGetFlag = True Then
 
                         ''各項目の合計 ＝ 各集計項目の合計
                         '' [合計項目Ｎo]合計 =集計項目[No]-集計項目[No]
-                        itemTenmei = mstr取得(int取得) & mstr明細(int明細)
+                        str取得明細 = mstr取得(int取得) & mstr明細(int明細)
                         ' Starts from whatever expression the column already has, which
                         ' subDtb_Item set to "" for items 41 to 49. Running this method a second
                         ' time would append every term again, so it must run once, after
                         ' subDtb_Item.
-                        exp = mdtb明細.Columns(itemTenmei).Expression
+                        exp = mdtb明細.Columns(str取得明細).Expression
 
 
                         For int集計 = 1 To C_取得
@@ -453,7 +445,7 @@ Partial Public Class mFrm集計明細会社DD
                                         If gPara取得(int集計).intTotal41 = 0 Then
                                             ' A flag of 0 jumps past the assignment, so the
                                             ' expression is left unchanged for this source item.
-                                            GoTo NextJ
+                                            GoTo Next集計
                                         Else
                                             str集計名 = mstr取得(int集計) & mstr明細(int明細)
                                             If gPara取得(int集計).intTotal41 = 1 Then
@@ -465,7 +457,7 @@ Partial Public Class mFrm集計明細会社DD
 
                                     Case 42
                                         If gPara取得(int集計).intTotal42 = 0 Then
-                                            GoTo NextJ
+                                            GoTo Next集計
                                         Else
                                             str集計名 = mstr取得(int集計) & mstr明細(int明細)
                                             If gPara取得(int集計).intTotal42 = 1 Then
@@ -477,7 +469,7 @@ Partial Public Class mFrm集計明細会社DD
 
                                     Case 43
                                         If gPara取得(int集計).intTotal43 = 0 Then
-                                            GoTo NextJ
+                                            GoTo Next集計
                                         Else
                                             str集計名 = mstr取得(int集計) & mstr明細(int明細)
                                             If gPara取得(int集計).intTotal43 = 1 Then
@@ -489,7 +481,7 @@ Partial Public Class mFrm集計明細会社DD
 
                                     Case 44
                                         If gPara取得(int集計).intTotal44 = 0 Then
-                                            GoTo NextJ
+                                            GoTo Next集計
                                         Else
                                             str集計名 = mstr取得(int集計) & mstr明細(int明細)
                                             If gPara取得(int集計).intTotal44 = 1 Then
@@ -501,7 +493,7 @@ Partial Public Class mFrm集計明細会社DD
 
                                     Case 45
                                         If gPara取得(int集計).intTotal45 = 0 Then
-                                            GoTo NextJ
+                                            GoTo Next集計
                                         Else
                                             str集計名 = mstr取得(int集計) & mstr明細(int明細)
                                             If gPara取得(int集計).intTotal45 = 1 Then
@@ -513,7 +505,7 @@ Partial Public Class mFrm集計明細会社DD
 
                                     Case 46
                                         If gPara取得(int集計).intTotal46 = 0 Then
-                                            GoTo NextJ
+                                            GoTo Next集計
                                         Else
                                             str集計名 = mstr取得(int集計) & mstr明細(int明細)
                                             If gPara取得(int集計).intTotal46 = 1 Then
@@ -525,7 +517,7 @@ Partial Public Class mFrm集計明細会社DD
 
                                     Case 47
                                         If gPara取得(int集計).intTotal47 = 0 Then
-                                            GoTo NextJ
+                                            GoTo Next集計
                                         Else
                                             str集計名 = mstr取得(int集計) & mstr明細(int明細)
                                             If gPara取得(int集計).intTotal47 = 1 Then
@@ -537,7 +529,7 @@ Partial Public Class mFrm集計明細会社DD
 
                                     Case 48
                                         If gPara取得(int集計).intTotal48 = 0 Then
-                                            GoTo NextJ
+                                            GoTo Next集計
                                         Else
                                             str集計名 = mstr取得(int集計) & mstr明細(int明細)
                                             If gPara取得(int集計).intTotal48 = 1 Then
@@ -549,7 +541,7 @@ Partial Public Class mFrm集計明細会社DD
 
                                     Case 49
                                         If gPara取得(int集計).intTotal49 = 0 Then
-                                            GoTo NextJ
+                                            GoTo Next集計
                                         Else
                                             str集計名 = mstr取得(int集計) & mstr明細(int明細)
                                             If gPara取得(int集計).intTotal49 = 1 Then
@@ -565,11 +557,11 @@ Partial Public Class mFrm集計明細会社DD
                                 ' column it names has to be present in mdtb明細 already. If no
                                 ' source is flagged, the expression stays "" and the column keeps
                                 ' its default of 0.
-                                mdtb明細.Columns(itemTenmei).Expression = exp
+                                mdtb明細.Columns(str取得明細).Expression = exp
 
                             End If
 
-NextJ:
+Next集計:
                         Next
 
 
@@ -666,30 +658,30 @@ NextJ:
     Private Sub subItem_04(ByVal int取得 As Integer)
 
         Dim int明細 As Integer
-        Dim itemTenmei As String
+        Dim str取得明細 As String
         Dim str取得 As String
 
         str取得 = mstr取得(int取得)
 
-        For int明細 = 1 To 20
+        For int明細 = 1 To C_明細
             If gPara明細(int明細).blnGetFlag = True Then
-                itemTenmei = str取得 & mstr明細(int明細)
+                str取得明細 = str取得 & mstr明細(int明細)
                 Select Case int明細
                     Case 1
 
                         '     0)数
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " , + SUM(NVL(A.TAKOSU   ,0 )) AS " & itemTenmei
+                                     & " , + SUM(NVL(A.TAKOSU   ,0 )) AS " & str取得明細
 
                     Case 2
                         '     1)金額(大計)
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " , + SUM(NVL(A.TADKEI   ,0 )) AS " & itemTenmei
+                                     & " , + SUM(NVL(A.TADKEI   ,0 )) AS " & str取得明細
 
                     Case 3
                         '     2)売上高(小計)
                         mstrSQL_Item = mstrSQL_Item _
-                                        & " , + SUM(NVL(A.TAUKEI   ,0 )) AS " & itemTenmei
+                                        & " , + SUM(NVL(A.TAUKEI   ,0 )) AS " & str取得明細
 
                     Case 4
                     Case 5
@@ -714,13 +706,13 @@ NextJ:
                     Case 14
                         '   13)一般仕入高//金額
                         mstrSQL_Item = mstrSQL_Item _
-                               & " , + SUM(NVL(A.TADKEIS  ,0 )) AS " & itemTenmei
+                               & " , + SUM(NVL(A.TADKEIS  ,0 )) AS " & str取得明細
 
 
                     Case 15
                         '   14)一般仕入高//売上高
                         mstrSQL_Item = mstrSQL_Item _
-                            & " , + SUM(NVL(A.TAUKEIS  ,0 )) AS " & itemTenmei
+                            & " , + SUM(NVL(A.TAUKEIS  ,0 )) AS " & str取得明細
 
                     Case 16
                         Exit Select
@@ -747,29 +739,29 @@ NextJ:
 
         Dim int明細 As Integer
         Dim str取得 As String
-        Dim itemTenmei As String
+        Dim str取得明細 As String
 
         str取得 = mstr取得(int取得)
 
-        For int明細 = 1 To 20
+        For int明細 = 1 To C_明細
             If gPara明細(int明細).blnGetFlag = True Then
-                itemTenmei = str取得 & mstr明細(int明細)
+                str取得明細 = str取得 & mstr明細(int明細)
                 Select Case int明細
                     Case 1
 
                         '     0)数
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " , + SUM(NVL(A.TYKOSU   ,0 )) AS " & itemTenmei
+                                     & " , + SUM(NVL(A.TYKOSU   ,0 )) AS " & str取得明細
 
                     Case 2
                         '     1)金額(大計)
                         mstrSQL_Item = mstrSQL_Item _
-                                     & " , + SUM(NVL(A.TYDKEI   ,0 )) AS " & itemTenmei
+                                     & " , + SUM(NVL(A.TYDKEI   ,0 )) AS " & str取得明細
 
                     Case 3
                         '     2)売上高(小計)
                         mstrSQL_Item = mstrSQL_Item _
-                                        & " , + SUM(NVL(A.TYUKEI   ,0 )) AS " & itemTenmei
+                                        & " , + SUM(NVL(A.TYUKEI   ,0 )) AS " & str取得明細
 
 
                     Case 4
@@ -796,13 +788,13 @@ NextJ:
                     Case 14
                         '   13)一般仕入高//金額
                         mstrSQL_Item = mstrSQL_Item _
-                                & " , + SUM(NVL(A.TYDKEIS  ,0 )) AS " & itemTenmei
+                                & " , + SUM(NVL(A.TYDKEIS  ,0 )) AS " & str取得明細
 
 
                     Case 15
                         '   14)一般仕入高//売上高
                         mstrSQL_Item = mstrSQL_Item _
-                                & " , + SUM(NVL(A.TYUKEIS  ,0 )) AS " & itemTenmei
+                                & " , + SUM(NVL(A.TYUKEIS  ,0 )) AS " & str取得明細
 
                     Case 16
                         Exit Select

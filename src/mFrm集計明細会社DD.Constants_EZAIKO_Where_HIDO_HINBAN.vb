@@ -13,7 +13,7 @@ Partial Public Class mFrm集計明細会社DD
     Private Const C_予１ As Integer = 15                '
     Private Const C_端末番号 As Integer = 17            '
     Private Const C_時間帯 As Integer = 18              '
-    Private Const C_基本 As Integer = (50 + 0)          'ALL↑
+    Private Const C_基本 As Integer = 50          'ALL↑
 
     ' gPara基本 indexes of the basic items that subURIAGE_Where selects on.
     Private Const C_TENPO As Integer = 3            '店舗
@@ -54,9 +54,6 @@ Partial Public Class mFrm集計明細会社DD
     Private Const C_出荷日 As Integer = 44          '出荷日
     Private Const C_入り数 As Integer = 45          '入数
 
-    'ＳＱＬ文毎(各々はクエリーを示す).
-
-
     '-----------抽出条件作成---2008.4..09-----------
     '機能：売上抽出条件（項目名は先頭に表を表す英字を課す）を元にＳＱＬＷｈｅｒｅを完成させる.
     '詳細：セットされた　抽出条件を元にＳＱＬ文中 Ｗｈｅｒｅに続く条件文を作成.
@@ -67,7 +64,7 @@ Partial Public Class mFrm集計明細会社DD
         Dim intIndex As Integer
         ' gPara基本 must have elements up to index 50. A condition is written only for entries whose
         ' blnWhereFlag is True, and conditions are joined with AND in index order.
-        For intIndex = 1 To (50 + 0)                    '抽出条件数.
+        For intIndex = 1 To C_基本                    '抽出条件数.
             With gPara基本(intIndex)
                 If .blnWhereFlag = True Then            '抽出項目（フラグあり） の時 
                     Select Case intIndex
@@ -521,7 +518,7 @@ EXIT_001:
         Dim str取得 As String = mstr取得(int取得)       '取得期間名（"当日分"等）の設定.
         Dim strItem As String                           '項目名　登録用変数.
 
-        For intIndex = 1 To (20)                        '１項目最大１列.
+        For intIndex = 1 To C_明細                        '１項目最大１列.
             '取得するか <= フラグチェック
             If gPara明細(intIndex).blnGetFlag = True Then
                 '頭に期間名をセットする.
@@ -572,9 +569,6 @@ EXIT_001:
 
     End Sub
 
-    '**************************************************
-    '売上期別の場合のＳＱＬ文作成処理関数.
-    '***************************************************
 
     '売上集計用出力項目作成処理関数.
     '2006/08/23 品番集計月報への変更機（月間取得5分析と統一化）    
@@ -588,10 +582,10 @@ EXIT_001:
         'メーカー
         mstrSQL_Head = mstrSQL_Head + " " & _
                     " NVL(A.MAKER  ,0 ) AS " & _
-                    " " & mstr基本(8) & ""
+                    " " & mstr基本(C_メー)
         ' Items added by subHINBAN_Item start with a comma and follow this column.
         mstrSQL_Head = mstrSQL_Head + " ,NVL(A.HINBAN ,' ' ) AS " & _
-                    " " & mstr基本(26) & ""
+                    " " & mstr基本(C_HINBAN)
 
         'Else想定外の処理の為（念のため）！（分析区分範囲がFromＴｏの場合そんな項目はないのだが）
         mstrSQL_Item = " " 'FROM 画面にて作成.品番Ｍ
@@ -628,7 +622,7 @@ EXIT_001:
         Dim str取得 As String = mstr取得(int取得)       '取得期間名（"当日分"等）の設定.
         Dim strItem As String                           '項目名　登録用変数
 
-        For intIndex = 1 To (20)                        '１項目最大１列.
+        For intIndex = 1 To C_明細                        '１項目最大１列.
             '取得するか <= フラグチェック
             If gPara明細(intIndex).blnGetFlag = True Then
                 '頭に期間名をセットする.

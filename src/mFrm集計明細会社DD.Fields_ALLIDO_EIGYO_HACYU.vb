@@ -1,4 +1,3 @@
-Imports System.IO         'FileStream Class 使用の為
 Imports Oracle.DataAccess.Client
 
 
@@ -40,11 +39,11 @@ Partial Public Class mFrm集計明細会社DD
     Public gblnKaisya_FT As Boolean = False
 
     ''' <summary>
-    ''' Index 0 of these arrays is never read by the Where loops, which run from 1 to C_基本, so valid
-    ''' entries are 1 to 50 (and 1 to 70 for 取得).
+    ''' Index 0 of gPara基本 and gPara取得 is never read: their loops run from 1 to C_基本 and 1 to
+    ''' C_取得, so valid entries are 1 to 50 and 1 to 70.
     ''' </summary>
-    Public gPara基本(50) As 基本項目
-    Public gPara取得(70) As 取得項目
+    Public gPara基本(C_基本) As 基本項目
+    Public gPara取得(C_取得) As 取得項目
     Public gPara明細(C_明細) As 明細項目
     Public gParaソート(C_ソート) As ソート項目
     Public gParaヒント(C_ヒント) As ヒント項目
@@ -129,16 +128,15 @@ Partial Public Class mFrm集計明細会社DD
     Dim mbln強制終了 As Boolean = False
     Dim mblnDBOpen As Boolean
     Dim mdtb明細 As DataTable
-    Dim mstr基本(50) As String
+    Dim mstr基本(C_基本) As String
     Dim mstr明細(C_明細) As String
     Dim mstr取得(C_取得) As String
-    Dim mintGroup(50) As Integer
+    Dim mintGroup(C_基本) As Integer
     Dim mintGROUP_Max As Integer
     Dim mstrSQL_Item0 As String
     Dim mstrSQL_Item1 As String
     Dim mstrSQL_From0 As String
     Dim mstrSQL_From1 As String
-    Dim mstrSQL_From2 As String
     Public mstrSQL_Where0 As String
     Public mstrSQL_Where1 As String
     Dim mstrHAVING_Yosan As String
@@ -146,9 +144,9 @@ Partial Public Class mFrm集計明細会社DD
     Dim mstrSQL_From1_A As String
     Public gintRowCo As Integer
     ''' <summary>
-    ''' Sized 0 to 10 by C_担当 - 1; index 7 is the flag checked before subTENPO_ADD is called.
+    ''' Sized 0 to 10 to match subTable_Chk_Clear (clears 1 to 10); index 7 is checked before subTENPO_ADD.
     ''' </summary>
-    Dim blnTable(C_担当 - 1) As Boolean
+    Dim blnTable(10) As Boolean
     Public gblnCancel As Boolean
 
     '----出力用　（固定）
@@ -173,9 +171,6 @@ Partial Public Class mFrm集計明細会社DD
 
 #Region " ････ 全移動データ抽出ＳＱＬ作成 ･･･"
     Private Sub subMake_SQL_ALLIDO(ByVal int取得 As Integer)
-        Dim int明細 As Integer
-        Dim str取得 As String
-        Dim str取得明細 As String
 
         mstrSQL = ""
         mstrSQL_Head = " SELECT "
@@ -277,10 +272,6 @@ Partial Public Class mFrm集計明細会社DD
 #End Region
 #Region " ････ 営業データ抽出ＳＱＬ作成 ･･･"
     Private Sub subMake_SQL_EIGYO(ByVal int取得 As Integer)
-        Dim int明細 As Integer
-        Dim str取得 As String
-        Dim str取得明細 As String
-        Const C_売上金額 As Integer = 2
 
         mstrSQL = ""
         mstrSQL_Head = " SELECT "
@@ -384,13 +375,6 @@ Partial Public Class mFrm集計明細会社DD
 #Region " ････ 営業データ抽出Where条件 ･･･"
     Private Sub subEIGYO_Where()
         Dim int基本 As Integer
-        Dim int取得 As Integer
-        Dim str取得 As String
-        Dim int明細 As Integer
-        Dim str明細 As String
-        Dim str取得明細 As String
-
-        Const C_売上金額 As Integer = 2
 
         ' Each entry adds a condition only when its blnWhereFlag is True, so an entry with no
         ' filter adds nothing.
@@ -401,7 +385,7 @@ Partial Public Class mFrm集計明細会社DD
                     Select Case int基本
                         Case 1
                             '年月日
-                            If gPara基本(2).blnWhereFlag = False Then
+                            If gPara基本(C_時間).blnWhereFlag = False Then
 
                                 ' Equal bounds become "=", for example 20240101 to 20240101 gives
                                 ' A.YMD = 20240101. The full range 0 to 99999999 or above adds no
@@ -461,9 +445,6 @@ Partial Public Class mFrm集計明細会社DD
 #End Region
 #Region " ････ 発注入荷データ抽出ＳＱＬ作成 ･･･"
     Private Sub subMake_SQL_HACYU(ByVal int取得 As Integer)
-        Dim int明細 As Integer
-        Dim str取得 As String
-        Dim str取得明細 As String
 
         mstrSQL = ""
         mstrSQL_Head = " SELECT "

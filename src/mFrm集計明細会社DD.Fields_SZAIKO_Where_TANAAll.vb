@@ -52,18 +52,18 @@ Partial Public Class mFrm集計明細会社DD
     '2008/04/15
     Private Sub subSZAIKO_Where()
         '----------------------------------------------
-        Dim ii As Integer
+        Dim int基本 As Integer
 
         ' Loops over entries 1 to C_基本 (50), so gPara基本 must reach index 50. Entry 0 is never
         ' read, and each index means a fixed condition, as the Case labels show.
-        For ii = 1 To C_基本
+        For int基本 = 1 To C_基本
 
-            With gPara基本(ii)
+            With gPara基本(int基本)
 
                 ' Entries whose blnWhereFlag is False add nothing, whatever their From and To
                 ' hold.
                 If .blnWhereFlag = True Then
-                    Select Case ii
+                    Select Case int基本
                         Case 1
                         Case 2
                         '-------------------------------------------------------
@@ -388,7 +388,7 @@ Partial Public Class mFrm集計明細会社DD
                                 End If
                             End If
 
-                        Case 36     ' 行退商品
+                        Case 36     ' 店舗グループ
                             If .lngFrom = 0 And .lngTo >= 999 Then
                             Else
                                 ' Both of the I-table cases share slot 7, so the join is requested
@@ -404,7 +404,7 @@ Partial Public Class mFrm集計明細会社DD
                                 End If
                             End If
 
-                        Case 37     ' 行退分類
+                        Case 37     ' 業態コード
                             If .lngFrom = 0 And .lngTo >= 999 Then
                             Else
                                 If blnTable(7) = False Then

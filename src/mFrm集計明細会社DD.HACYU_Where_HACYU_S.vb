@@ -131,7 +131,7 @@ Partial Public Class mFrm集計明細会社DD
                         End If
                     End If
 
-                    ' 4 - 店グループ
+                    ' 4 - 分類グループ
 
 
 
@@ -143,12 +143,12 @@ Partial Public Class mFrm集計明細会社DD
                         GoTo NextWhere
                     End If
 
-                    ''店テーブル追加がまだの場合 
+                    ''部門テーブル追加がまだの場合 
                     If blnTable(1) = False Then
                         subBUMON_Add()
                     End If
 
-                    ''店テーブル追加がまだの場合 
+                    ''分類テーブル追加がまだの場合 
                     If blnTable(2) = False Then
                         subBUNRI_Add()
                     End If
@@ -163,7 +163,7 @@ Partial Public Class mFrm集計明細会社DD
 
                     End If
 
-                    ' 5 - 担当者グループ
+                    ' 5 - 部門グループ
                 Case 5
                     If gPara基本(j).lngFrom = 0 And gPara基本(j).lngTo >= 9999 Then
                         GoTo NextWhere
@@ -510,16 +510,9 @@ NextWhere:
         End If
 
     End Sub
-    ''500           6           0.Select max(FCNT) from SSTAB  インデックス
-    ''100           102       第 1極TIDa from SSTAB  ﾀﾌﾞ名
-    ''50            128         第 1極CAPTION from SSTAB   見出し
-    ''1             4             VISIBLETYPE from SSTAB       0:Visible,   1:Dummy Visible,   9:Invisible
-    ''1             1             TABTYPE from SSTAB        0: USER,  1:ｿﾌﾄｸﾘｱ
 
     ''SQLを作成する
     Private Sub subMake_SQL_HACYU_S(ByVal int取得 As Integer)
-
-        Dim i As Integer
 
         mstrSQL = ""   ''初期化
         mstrSQL_Head = " SELECT "
@@ -535,23 +528,23 @@ NextWhere:
 
         ' The filter always starts by dropping rows whose DELDATE is not 0. Every later clause is
         ' appended with AND, so this base condition must stay first.
-        mstrSQL_where = " WHERE  A.DELDATE = 0 "
+        mstrSQL_Where = " WHERE  A.DELDATE = 0 "
         ' The flag set uses the gintKaisya_S to gintKaisya_E range of companies. The flag clear
         ' uses only gintIni会社.
         If gblnKaisya_FT = False Then
-            mstrSQL_where = mstrSQL_where & " AND A.KAISYA = " & gintIni会社
+            mstrSQL_Where = mstrSQL_Where & " AND A.KAISYA = " & gintIni会社
         Else
-            mstrSQL_where = mstrSQL_where & " AND A.KAISYA BETWEEN " & gintKaisya_S & " AND " & gintKaisya_E
+            mstrSQL_Where = mstrSQL_Where & " AND A.KAISYA BETWEEN " & gintKaisya_S & " AND " & gintKaisya_E
         End If
 
         ''各種除外チェック 
         If gblnSIEndDate = True Then
-            mstrSQL_where = mstrSQL_where & "  AND  A.SIENDDATE = 0 "
+            mstrSQL_Where = mstrSQL_Where & "  AND  A.SIENDDATE = 0 "
         End If
 
 
 
-        ' This is reset here because the group clause is the last part joined into mstrSQL.
+        ' Reset before subHACYU_基本, which opens GROUP BY only while this is still "".
         mstrSQL_Group = ""
 
         ''店、部門などのテーブル追加があった場合 
@@ -566,24 +559,20 @@ NextWhere:
         ' are joined below.
         Call subHACYU_Where()
 
-        ''並び順を作成
-        ''部門別なら  部門   = rollup( A.MAKER , A.KANRI , A.HINBAN , A.COLORNM)　となる.
 
         ''   mstrSQL_Head + mstrSQL_Item + mstrSQL_From + mstrSQL_From5 + mstrSQL_Where + mstrSQL_Where5 + mstrSQL_Group
-        mstrSQL = mstrSQL_Head & mstrSQL_Item & mstrSQL_From & mstrSQL_From5 & mstrSQL_where & mstrSQL_where5 & mstrSQL_Group
+        mstrSQL = mstrSQL_Head & mstrSQL_Item & mstrSQL_From & mstrSQL_From5 & mstrSQL_Where & mstrSQL_Where5 & mstrSQL_Group
 
     End Sub
     ''移動集計 サブ集計表形式での集計項目
     Private Sub subHACYU_S_Item(ByVal int取得 As Integer)
 
         Dim j As Integer '' 集計項目の先頭単語にインクリメント
-        Dim strBuf As String ''
-        Dim jj As Integer
-        Dim strFLD As String
-        Dim strSFLD As String
-        strBuf = mstr取得(int取得)
+        Dim str取得 As String
+        Dim str取得明細 As String
+        str取得 = mstr取得(int取得)
         j = 1
-        ' The loop runs j from 1 to 20, so gPara明細 and mstr明細 need index 20. Only items 1 to 3
+        ' The loop runs j from 1 to C_明細, so gPara明細 and mstr明細 need index C_明細. Only items 1 to 3
         ' produce a column, and others that are flagged add nothing.
         Do
             ''２文字目以降を設定
@@ -591,8 +580,7 @@ NextWhere:
             If gPara明細(j).blnGetFlag = True Then
                 ' The column alias is mstr取得(int取得) followed by mstr明細(j), so the same measure can
                 ' appear under different prefixes.
-                strFLD = mstr明細(j)
-                strSFLD = strBuf & strFLD
+                str取得明細 = str取得 & mstr明細(j)
 
                 Select Case j
                     ''2006/06/05
@@ -600,16 +588,16 @@ NextWhere:
                 Case 1      ''数量
                     ' This is the net quantity, ordered minus SIKOSU, with NULL counted as 0. For
                     ' example, KOSU 5 and SIKOSU 2 give 3.
-                    mstrSQL_Item &= " ,SUM(NVL(A.KOSU   ,0 ) -  NVL(A.SIKOSU   ,0 )) AS " & strSFLD
+                    mstrSQL_Item &= " ,SUM(NVL(A.KOSU   ,0 ) -  NVL(A.SIKOSU   ,0 )) AS " & str取得明細
 
                 Case 2      ''売上金額
                     ' Amount is SUM(DKIN*KOSU) minus SUM(DKIN*SIKOSU). For example, DKIN 100, KOSU
                     ' 5 and SIKOSU 2 give 500 - 200 = 300. A NULL price or quantity counts as 0.
                     mstrSQL_Item &= " ,+ SUM(NVL(A.DKIN   ,0 ) * NVL(A.KOSU   ,0 ))" & _
-                                    "  - SUM(NVL(A.DKIN   ,0 ) * NVL(A.SIKOSU   ,0 )) AS " & strSFLD
+                                    "  - SUM(NVL(A.DKIN   ,0 ) * NVL(A.SIKOSU   ,0 )) AS " & str取得明細
                 Case 3      ''仕入金額
                     mstrSQL_Item &= " ,+ SUM(NVL(A.UKIN   ,0 ) * NVL(A.KOSU   ,0 ))" & _
-                                    "  - SUM(NVL(A.UKIN   ,0 ) * NVL(A.SIKOSU   ,0 )) AS " & strSFLD
+                                    "  - SUM(NVL(A.UKIN   ,0 ) * NVL(A.SIKOSU   ,0 )) AS " & str取得明細
 
                 End Select
 
@@ -617,7 +605,7 @@ NextWhere:
 
             j = j + 1
 
-        Loop Until j > 20
+        Loop Until j > C_明細
 
     End Sub
 

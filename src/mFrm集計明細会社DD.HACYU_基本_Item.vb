@@ -207,31 +207,31 @@ Partial Public Class mFrm集計明細会社DD
     '*****************************************************************************************************************
     Private Sub subHACYU_Item(ByVal int取得 As Integer)
 
-        Dim cnti As Integer
-        Dim wkstr As String
-        Dim wkstr取得 As String
+        Dim int明細 As Integer
+        Dim str取得明細 As String
+        Dim str取得 As String
 
         '   SQL登録
-        wkstr取得 = mstr取得(int取得)
+        str取得 = mstr取得(int取得)
 
-        ' Only figures 1 to 3 produce SQL. A flagged figure from 4 to 20 adds nothing.
-        For cnti = 1 To 20
-            If gPara明細(cnti).blnGetFlag Then
+        ' Only figures 1 to 3 produce SQL. A flagged figure from 4 to C_明細 adds nothing.
+        For int明細 = 1 To C_明細
+            If gPara明細(int明細).blnGetFlag Then
                 ' The alias is the prefix for int取得 followed by the figure's own name, so each
                 ' source gets distinct column names.
-                wkstr = wkstr取得 & mstr明細(cnti)
-                Select Case cnti
+                str取得明細 = str取得 & mstr明細(int明細)
+                Select Case int明細
                     Case 1
                         ' Each figure starts with a comma, so mstrSQL_Item must follow at
                         ' least one select column.
-                        mstrSQL_Item = mstrSQL_Item & " ,SUM(NVL(A.KOSU   ,0 )) AS " & wkstr
+                        mstrSQL_Item = mstrSQL_Item & " ,SUM(NVL(A.KOSU   ,0 )) AS " & str取得明細
                     Case 2      'DKIN
                         ' The price is multiplied by the quantity on each row before summing.
                         ' For example, rows (100, 2) and (50, 3) give 350. A null price or
                         ' quantity counts as 0.
-                        mstrSQL_Item = mstrSQL_Item & " ,SUM(NVL(A.DKIN   ,0 ) * NVL(A.KOSU   ,0 )) AS " & wkstr
+                        mstrSQL_Item = mstrSQL_Item & " ,SUM(NVL(A.DKIN   ,0 ) * NVL(A.KOSU   ,0 )) AS " & str取得明細
                     Case 3      'UKIN
-                        mstrSQL_Item = mstrSQL_Item & " ,SUM(NVL(A.UKIN   ,0 ) * NVL(A.KOSU   ,0 )) AS " & wkstr
+                        mstrSQL_Item = mstrSQL_Item & " ,SUM(NVL(A.UKIN   ,0 ) * NVL(A.KOSU   ,0 )) AS " & str取得明細
 
                 End Select
             End If

@@ -235,30 +235,30 @@ Partial Public Class mFrm集計明細会社DD
 
   Private Sub subItemHS_通常(ByVal int取得 As Integer)
     Dim intCnt As Integer
-    Dim Wstr明細 As String
+    Dim str取得 As String
 
-    Wstr明細 = mstr取得(int取得)
+    str取得 = mstr取得(int取得)
 
-    For intCnt = 1 To 20
+    For intCnt = 1 To C_明細
       With gPara明細(intCnt)
         If .blnGetFlag Then
-          Dim W明細 As String
+          Dim str取得明細 As String
           ' The column alias is the prefix for int取得 followed by the name for the item, so the
           ' same name is used in both branches.
-          W明細 = Wstr明細 & mstr明細(intCnt)
+          str取得明細 = str取得 & mstr明細(intCnt)
 
           Select Case intCnt
             Case 1
-              ' Branch 0 negates every sum, so after the UNION ALL its rows cancel against the
-              ' branch 1 rows.
-              mstrSQL_Item0 = mstrSQL_Item0 & " ,- SUM(NVL(A.KOSU   ,0 )) AS " & W明細
-              mstrSQL_Item1 = mstrSQL_Item1 & " ,SUM(NVL(A.KOSU   ,0 )) AS " & W明細
+              ' Branch 0 negates every sum, so movements after gintTanaDate, up to a later stocktake,
+              ' are taken back out.
+              mstrSQL_Item0 = mstrSQL_Item0 & " ,- SUM(NVL(A.KOSU   ,0 )) AS " & str取得明細
+              mstrSQL_Item1 = mstrSQL_Item1 & " ,SUM(NVL(A.KOSU   ,0 )) AS " & str取得明細
             Case 2
-              mstrSQL_Item0 = mstrSQL_Item0 & " ,- SUM(NVL(A.DKEI   ,0 )) AS " & W明細
-              mstrSQL_Item1 = mstrSQL_Item1 & " ,SUM(NVL(A.DKEI   ,0 )) AS " & W明細
+              mstrSQL_Item0 = mstrSQL_Item0 & " ,- SUM(NVL(A.DKEI   ,0 )) AS " & str取得明細
+              mstrSQL_Item1 = mstrSQL_Item1 & " ,SUM(NVL(A.DKEI   ,0 )) AS " & str取得明細
             Case 3
-              mstrSQL_Item0 = mstrSQL_Item0 & " ,- SUM(NVL(A.UKEI   ,0 )) AS " & W明細
-              mstrSQL_Item1 = mstrSQL_Item1 & " ,SUM(NVL(A.UKEI   ,0 )) AS " & W明細
+              mstrSQL_Item0 = mstrSQL_Item0 & " ,- SUM(NVL(A.UKEI   ,0 )) AS " & str取得明細
+              mstrSQL_Item1 = mstrSQL_Item1 & " ,SUM(NVL(A.UKEI   ,0 )) AS " & str取得明細
             Case 4
             ' A Visual Basic Case with an empty body does not fall through, so items 4 to 8 add no
             ' column and only item 9 reads DKEIN.
@@ -267,11 +267,11 @@ Partial Public Class mFrm集計明細会社DD
             Case 7
             Case 8
             Case 9
-              mstrSQL_Item0 = mstrSQL_Item0 & " ,- SUM(NVL(A.DKEIN ,0 )) AS " & W明細
-              mstrSQL_Item1 = mstrSQL_Item1 & " ,SUM(NVL(A.DKEIN ,0 )) AS " & W明細
+              mstrSQL_Item0 = mstrSQL_Item0 & " ,- SUM(NVL(A.DKEIN ,0 )) AS " & str取得明細
+              mstrSQL_Item1 = mstrSQL_Item1 & " ,SUM(NVL(A.DKEIN ,0 )) AS " & str取得明細
             Case 10
-              mstrSQL_Item0 = mstrSQL_Item0 & " ,- SUM(NVL(A.UKEIN ,0 )) AS " & W明細
-              mstrSQL_Item1 = mstrSQL_Item1 & " ,SUM(NVL(A.UKEIN ,0 )) AS " & W明細
+              mstrSQL_Item0 = mstrSQL_Item0 & " ,- SUM(NVL(A.UKEIN ,0 )) AS " & str取得明細
+              mstrSQL_Item1 = mstrSQL_Item1 & " ,SUM(NVL(A.UKEIN ,0 )) AS " & str取得明細
             Case Else
           End Select
         End If

@@ -1,20 +1,6 @@
 Partial Public Class mFrm集計明細会社DD
     Inherits System.Windows.Forms.Form
 
-#Region " グローバル変数宣言 "
-#End Region
-
-#Region " 共有変数宣言 "
-#Region " スタティック "
-    ''//-------------------------------------------------------------------------------
-    ''// 抽出条件に関する項目
-    ''//-------------------------------------------------------------------------------
-
-
-#End Region
-#End Region
-#Region "部品用共通変数"
-#End Region
 
 #Region " WHERE句を設定するサブルーチン "
     ''' <summary>
@@ -24,18 +10,18 @@ Partial Public Class mFrm集計明細会社DD
     ''' </summary>
     Private Sub subHSIIRE_Where()
 
-        Dim iListCnt As Integer     '// ループ制御
+        Dim int基本 As Integer     '// ループ制御
 
         ' Indexes 1 to 50 are read, so gPara基本 must have at least 51 elements. Entries 38 to 50
         ' have no Case below and add nothing even when flagged.
-        For iListCnt = 1 To C_基本
+        For int基本 = 1 To C_基本
             '//***項目入力されている物に該当する項目をWHERE条件に追加
-            With gPara基本(iListCnt)
+            With gPara基本(int基本)
                 If Not .blnWhereFlag Then
                     GoTo NextLoop
                 End If
 
-                Select Case iListCnt
+                Select Case int基本
                     Case 1, 2   '// 上限、下限はWHERE条件に加えない
                         GoTo NextLoop
 
@@ -50,7 +36,7 @@ Partial Public Class mFrm集計明細会社DD
                             ' Equality is tested before the full-range test, so From = To = 0
                             ' still adds "A.TENPO = 0". A range of 0 to 99999 or more adds
                             ' nothing, while 0 to 500 adds "A.TENPO BETWEEN 0 AND 500".
-                            If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                            If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                                 mstrSQL_Where = mstrSQL_Where & "  AND  A.TENPO = " & CStr(.lngFrom)
                             Else
                                 If .lngFrom = 0 And .lngTo >= 99999 Then
@@ -82,7 +68,7 @@ Partial Public Class mFrm集計明細会社DD
                             subBUNRI_Add()
                         End If
 
-                        If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                        If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                             ' NVL turns a null group into 0, so a range starting at 0 also keeps
                             ' rows that have no group.
                             mstrSQL_Where = mstrSQL_Where & "  AND  NVL(C.GRUP, 0 ) = " & CStr(.lngFrom)
@@ -102,7 +88,7 @@ Partial Public Class mFrm集計明細会社DD
                             subBUMON_Add()
                         End If
 
-                        If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                        If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                             mstrSQL_Where = mstrSQL_Where & "  AND  NVL(B.GRUP , 0 ) = " & CStr(.lngFrom)
                         Else
                             mstrSQL_Where = mstrSQL_Where & "  AND  NVL(B.GRUP , 0 )" _
@@ -114,7 +100,7 @@ Partial Public Class mFrm集計明細会社DD
                             '// In条件
                             mstrSQL_Where = mstrSQL_Where & "  AND  A.BUMON " & mstrWhereInBumon
                         Else
-                            If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                            If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                                 mstrSQL_Where = mstrSQL_Where & "  AND  A.BUMON = " & CStr(.lngFrom)
                             Else
                                 If .lngFrom = 0 And .lngTo >= 9999 Then
@@ -131,7 +117,7 @@ Partial Public Class mFrm集計明細会社DD
                             '// In条件
                             mstrSQL_Where = mstrSQL_Where & "  AND  A.SIIRE " & mstrWhereInSiire
                         Else
-                            If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                            If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                                 mstrSQL_Where = mstrSQL_Where & "  AND  A.SIIRE = " & CStr(.lngFrom)
                             Else
                                 If .lngFrom = 0 And .lngTo >= 999999 Then
@@ -148,7 +134,7 @@ Partial Public Class mFrm集計明細会社DD
                             '// In条件
                             mstrSQL_Where = mstrSQL_Where & "  AND  A.MAKER " & mstrWhereInMaker
                         Else
-                            If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                            If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                                 mstrSQL_Where = mstrSQL_Where & "  AND  A.MAKER = " & CStr(.lngFrom)
                             Else
                                 If .lngFrom = 0 And .lngTo >= 999999999 Then
@@ -169,7 +155,7 @@ Partial Public Class mFrm集計明細会社DD
                         If Not blnTable(3) Then
                             subSYOHN_Add()
                         End If
-                        If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                        If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                             mstrSQL_Where = mstrSQL_Where _
                                         & "  AND  NVL(D.CLASS , 0 ) = " & CStr(.lngFrom)
                         Else
@@ -179,7 +165,7 @@ Partial Public Class mFrm集計明細会社DD
                         End If
 
                     Case 10  '// JANコード
-                        If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                        If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                             mstrSQL_Where = mstrSQL_Where & "  AND  A.JAN   = " & CStr(.lngFrom)
                         Else
                             ' From = To is tested first, so a single JAN code always gives an
@@ -194,7 +180,7 @@ Partial Public Class mFrm集計明細会社DD
                         End If
 
                     Case 11  '// 担当者コード
-                        If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                        If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                             mstrSQL_Where = mstrSQL_Where & "  AND  A.TANTO = " & CStr(.lngFrom)
                         Else
                             If .lngFrom = 0 And .lngTo >= 9999999999999 Then
@@ -214,7 +200,7 @@ Partial Public Class mFrm集計明細会社DD
                         If Not blnTable(3) Then
                             subSYOHN_Add()
                         End If
-                        If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                        If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                             mstrSQL_Where = mstrSQL_Where _
                                         & "  AND  NVL(D.SYUKYU , 0) = " & CStr(.lngFrom)
                         Else
@@ -231,7 +217,7 @@ Partial Public Class mFrm集計明細会社DD
                         If Not blnTable(3) Then
                             subSYOHN_Add()
                         End If
-                        If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                        If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                             mstrSQL_Where = mstrSQL_Where _
                                         & "  AND  NVL(D.REPOT , 0) = " & CStr(.lngFrom)
                         Else
@@ -253,7 +239,7 @@ Partial Public Class mFrm集計明細会社DD
                             If Not blnTable(3) Then
                                 subSYOHN_Add()
                             End If
-                            If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                            If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                                 mstrSQL_Where = mstrSQL_Where _
                                             & "  AND  NVL(D.TANABAN, 0 ) = " & CStr(.lngFrom)
                             Else
@@ -270,7 +256,7 @@ Partial Public Class mFrm集計明細会社DD
                         If Not blnTable(3) Then
                             subSYOHN_Add()
                         End If
-                        If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                        If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                             mstrSQL_Where = mstrSQL_Where _
                                         & "  AND  NVL(D.ITAK , 0) = " & CStr(.lngFrom)
                         Else
@@ -340,7 +326,7 @@ Partial Public Class mFrm集計明細会社DD
                             '// In条件
                             mstrSQL_Where = mstrSQL_Where & "  AND  A.KISETU " & mstrWhereInKisetu
                         Else
-                            If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                            If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                                 mstrSQL_Where = mstrSQL_Where & "  AND  A.KISETU = " & CStr(.lngFrom)
                             Else
                                 If .lngFrom = 0 And .lngTo >= 9999 Then
@@ -361,7 +347,7 @@ Partial Public Class mFrm集計明細会社DD
                             '// In条件
                             mstrSQL_Where = mstrSQL_Where & "  AND  A.CYOUAI " & mstrWhereInSiire
                         Else
-                            If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                            If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                                 mstrSQL_Where = mstrSQL_Where & "  AND  A.CYOUAI = " & CStr(.lngFrom)
                             Else
                                 If .lngFrom = 0 And .lngTo >= 999999 Then
@@ -407,7 +393,7 @@ Partial Public Class mFrm集計明細会社DD
                         If Not blnTable(3) Then
                             subSYOHN_Add()
                         End If
-                        If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                        If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                             mstrSQL_Where = mstrSQL_Where _
                                         & "  AND  NVL(D.TANTO , 0 ) = " & CStr(.lngFrom)
                         Else
@@ -420,11 +406,11 @@ Partial Public Class mFrm集計明細会社DD
                             End If
                         End If
 
-                    Case 35  '// 処処分年月日
+                    Case 35  '// 処分年月日
                         If Not blnTable(3) Then
                             subSYOHN_Add()
                         End If
-                        If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                        If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                             mstrSQL_Where = mstrSQL_Where _
                                         & "  AND  NVL(D.SSDATE , 0 ) = " & CStr(.lngFrom)
                         Else
@@ -446,7 +432,7 @@ Partial Public Class mFrm集計明細会社DD
                             If Not blnTable(7) Then '//TENPO
                                 subTENPO_ADD()
                             End If
-                            If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                            If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                                 mstrSQL_Where = mstrSQL_Where _
                                             & "  AND  NVL(I.GRUP, 0 ) = " & CStr(.lngFrom)
                             Else
@@ -462,7 +448,7 @@ Partial Public Class mFrm集計明細会社DD
                             If Not blnTable(7) Then '//TENPO
                                 subTENPO_ADD()
                             End If
-                            If .lngFrom = .lngTo Then   '// 1:1比較（when終わらない場合）
+                            If .lngFrom = .lngTo Then   '// 1:1比較（From = To の場合）
                                 mstrSQL_Where = mstrSQL_Where _
                                             & "  AND  NVL(I.GYOUTAICD, 0 ) = " & CStr(.lngFrom)
                             Else

@@ -63,8 +63,7 @@ Partial Public Class mFrm集計明細会社DD
 		'Ｇｒｏｕｐ設定
 		mstrSQL_Group = ""
 		
-		' Clearing runs before the condition subs below, since they may fill From5 and Where5
-		' again.
+		' Clear the join flags before any sub below can add a table.
 		Call subTable_Chk_Clear()
 		
 		mstrSQL_Where = mstrSQL_Where & "  AND A.KUBN  IN ( 1 , 11 , 2 , 12 ) "
@@ -114,7 +113,7 @@ Partial Public Class mFrm集計明細会社DD
 		
 		strAs = mstr取得(int取得)
 		
-		For i = 1 To 20
+		For i = 1 To C_明細
 			
 			If gPara明細(i).blnGetFlag = True Then
 				

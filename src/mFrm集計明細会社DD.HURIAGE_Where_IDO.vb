@@ -11,13 +11,13 @@ Partial Public Class mFrm集計明細会社DD
     ''' "A.TENPO BETWEEN 100 AND 199".
     ''' </summary>
     Private Sub subHURIAGE_Where()
-        Dim ii1 As Integer '20040114汎用クローズ参加
+        Dim int基本 As Integer '20040114汎用クローズ参加
 
         ' gPara基本 must have an element at every index up to C_基本, or this loop fails.
-        For ii1 = 1 To C_基本 '20040114汎用クローズ参加
-            With gPara基本(ii1)
+        For int基本 = 1 To C_基本 '20040114汎用クローズ参加
+            With gPara基本(int基本)
                 If .blnWhereFlag Then
-                    Select Case ii1
+                    Select Case int基本
 
                         Case 1   '年度
                         Case 2   '期首月
@@ -368,22 +368,22 @@ Partial Public Class mFrm集計明細会社DD
 
     ''' <summary>
     ''' Adds one SUM column for each requested detail item. The alias is mstr取得(int取得) followed by
-    ''' mstr明細(int), so both arrays need entries at those indexes.
+    ''' mstr明細(int明細), so both arrays need entries at those indexes.
     ''' </summary>
     Private Sub subItemI_通常(ByVal int取得 As Integer)
         Dim strFLD As String
         Dim str取得 As String
-        Dim int As Integer
+        Dim int明細 As Integer
 
         str取得 = mstr取得(int取得)
-        ' gPara明細 and mstr明細 are read at indexes 1 to 20.
-        For int = 1 To 20
-            With gPara明細(int)
+        ' gPara明細 and mstr明細 are read at indexes 1 to C_明細.
+        For int明細 = 1 To C_明細
+            With gPara明細(int明細)
                 If .blnGetFlag = True Then
-                    strFLD = str取得 & mstr明細(int)
+                    strFLD = str取得 & mstr明細(int明細)
                     ' Only items 1, 2, 3, 14 and 15 add a column. A requested item with any other
                     ' number adds nothing.
-                    Select Case int
+                    Select Case int明細
                         Case 1 '個数
                             ' Each column begins with a comma, so at least one select column must
                             ' already be in place before the items. NVL turns missing amounts into

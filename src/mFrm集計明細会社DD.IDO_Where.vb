@@ -2,12 +2,10 @@ Imports clsCommDB
 Imports clsZAIDY
 Imports clsKMF
 Imports clsSNAME
-Imports System.IO                                 'ファイル関係の処理に必要
 
 Partial Public Class mFrm集計明細会社DD
 
     Inherits System.Windows.Forms.Form
-    'クラス変数
 
     ''' <summary>
     ''' Appends one "  AND ..." clause to mstrSQL_Where for each enabled item in gPara基本(1..C_基本).
@@ -200,7 +198,7 @@ Partial Public Class mFrm集計明細会社DD
                         Case 12       '性別'
                         Case 13      '年代'
 
-                        Case 14      '季節'
+                        Case 14      '集計区分'
                             ' Open range is 0 to 99. The check comes before the join, so an open
                             ' range adds no D.
                             If .lngFrom = 0 And .lngTo >= 99 Then
@@ -249,7 +247,7 @@ Partial Public Class mFrm集計明細会社DD
 
                         Case 18        '品名漢字'
 
-                        Case 19   '     '異動分類'
+                        Case 19   '委託'
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where = mstrSQL_Where & _
                               "  AND  A.ITAK = " & .lngFrom
@@ -317,9 +315,9 @@ Partial Public Class mFrm集計明細会社DD
                                     End If
                                 End If
                             End If
-                        Case 30   '性別
+                        Case 30   '品区分2'
 
-                        Case 31   '彩度'
+                        Case 31   '調合'
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where = mstrSQL_Where & _
                                     "  AND  A.CYOUAI = " & .lngFrom

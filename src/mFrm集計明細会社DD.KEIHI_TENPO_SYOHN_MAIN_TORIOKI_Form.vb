@@ -4,24 +4,9 @@ Imports Oracle.DataAccess.Client
 Partial Public Class mFrm集計明細会社DD
     Inherits System.Windows.Forms.Form
 
-    '-- 呼び出し元宣言
-    '0---ヘッタ不要（返品先会社）
-    '1---ヘッタ要（返品元会社）
-    '2005/04/11 En-----------------------------------------
 
-    '-- 呼び出し元へ戻す
     '-- 定数定義
     Private Const C_担当 As Integer = 11
-
-    'データベースオブジェクト 
-
-    '-- Ini ファイル
-
-    '2010/08/20 ---------------------------------------------------------------------
-    '2010/08/20 End-----------------------------------------------------------------
-
-    '---------------------
-    '---------------------
 
     ''' <summary>
     ''' Builds the expense total from IDOTZ rows with KUBN = 51 that are not deleted, grouped by the
@@ -29,8 +14,6 @@ Partial Public Class mFrm集計明細会社DD
     ''' </summary>
     Private Sub subMake_SQL_KEIHI(ByVal int取得 As Integer)
 
-        Dim i As Integer
-        Dim str取得 As String
 
         mstrSQL = ""
         mstrSQL_Head = " SELECT "
@@ -70,30 +53,30 @@ Partial Public Class mFrm集計明細会社DD
     End Sub
     Private Sub subKEIHI_基本()
         Dim i As Integer
-        Dim j As Integer
+        Dim int基本 As Integer
 
         ' Keys are read from index 0 through mintGROUP_Max inclusive, so mintGroup needs at least
         ' mintGROUP_Max + 1 entries. The first key gets no leading comma in the select list.
         For i = 0 To mintGROUP_Max
-            j = CInt(mintGroup(i))
+            int基本 = mintGroup(i)
             If i > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
             End If
             ' Only codes 1, 3, 36, 37, 40 and 46 write a GROUP BY expression, so only they get
             ' a separator there; the first of them opens GROUP BY.
-            Select Case j
+            Select Case int基本
                 Case 1, 3, 36, 37, 40, 46 '店舗
                     If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
             End Select
-            Select Case j
+            Select Case int基本
                 Case 1
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.DDATE,  0 ) AS  " & mstr基本(j)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.DDATE,  0 ) AS  " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.DDATE "
                 Case 3
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.TENPO,  0 ) AS " & mstr基本(j)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.TENPO,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.TENPO "
                 Case 36
-                    mstrSQL_Head = mstrSQL_Head & " NVL(I.GRUP,  0 ) AS " & mstr基本(j)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(I.GRUP,  0 ) AS " & mstr基本(int基本)
                     ' Grouping on the NVL expression puts NULL and 0 into one group, matching the
                     ' selected value.
                     mstrSQL_Group = mstrSQL_Group & " NVL(I.GRUP,0) "
@@ -101,23 +84,23 @@ Partial Public Class mFrm集計明細会社DD
                         Call subTENPO_ADD()
                     End If
                 Case 37
-                    mstrSQL_Head = mstrSQL_Head & " NVL(I.GYOUTAICD,  0 ) AS " & mstr基本(j)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(I.GYOUTAICD,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(I.GYOUTAICD,0) "
                     If blnTable(7) = False Then
                         Call subTENPO_ADD()
                     End If
                 Case 40
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.FRKUBN,  0 ) AS " & mstr基本(j)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.FRKUBN,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(A.FRKUBN,0) "
                     If blnTable(7) = False Then
                         Call subTENPO_ADD()
                     End If
                 Case 46
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.KAISYA,0  ) AS " & mstr基本(j)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.KAISYA,0  ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "
                 Case Else
                     ' Expenses have no column for the other keys; a constant keeps their place.
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(j)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(int基本)
             End Select
         Next
     End Sub
@@ -126,7 +109,7 @@ Partial Public Class mFrm集計明細会社DD
         Dim i As Integer
         Dim str取得 As String
         str取得 = mstr取得(int取得)
-        For i = 1 To 20
+        For i = 1 To C_明細
             Dim strColumn As String
             If gPara明細(i).blnGetFlag = True Then
                 strColumn = str取得 & mstr明細(i)
@@ -143,7 +126,6 @@ Partial Public Class mFrm集計明細会社DD
 
     Private Sub subKEIHI_Where()
         Dim i As Integer
-        Dim str取得 As String 'str取得は基本条件で使わない。
 
         For i = 1 To C_基本
             With gPara基本(i)
@@ -232,13 +214,12 @@ Partial Public Class mFrm集計明細会社DD
         '20120709 作成
 
 
-        Dim i As Integer
         mstrSQL = ""
         '-----------------------------------------------------------------------
         mstrSQL_Head = " SELECT "
         mstrSQL_Head = mstrSQL_Head & gParaヒント(0).strHinto
-        mstrSQL_Head = mstrSQL_Head & "  NVL(A.TENPO,  0 ) AS  " & mstr基本(3)
-        mstrSQL_Head = mstrSQL_Head & " ,NVL(A.CD   ,  0 ) AS  " & mstr基本(10)
+        mstrSQL_Head = mstrSQL_Head & "  NVL(A.TENPO,  0 ) AS  " & mstr基本(C_店舗)
+        mstrSQL_Head = mstrSQL_Head & " ,NVL(A.CD   ,  0 ) AS  " & mstr基本(C_商品)
 
 
         '-----------------------------------------------------------------------
@@ -339,7 +320,6 @@ Partial Public Class mFrm集計明細会社DD
     End Sub
     Private Sub subTORIOKI_Item(ByVal int取得 As Integer)
 
-        Dim str取得 As String
         ' Only int取得 = 55 adds the KUBN = 1 filter and item columns. Any other value yields a
         ' query without item columns.
         Select Case int取得

@@ -87,7 +87,7 @@ Partial Public Class mFrm集計明細会社DD
 
         w_str取得 = mstr取得(int取得)
 
-        For i = 1 To 20
+        For i = 1 To C_明細
             If gPara明細(i).blnGetFlag Then
                 ' The alias joins mstr取得(int取得) and mstr明細(i), so each column name carries both
                 ' the query kind and the detail item.
@@ -142,14 +142,13 @@ Partial Public Class mFrm集計明細会社DD
         '
         '-----------------------------------------------------------------------------------------
         Dim intLoop As Integer          'p-----上部ForｺﾝﾄﾛｰﾙA
-        Dim intDATA_Co As Integer
 
         Call subGROUP_Get()
 
         Call subDataTable_Name()
 
         ' Only when basic item 26 is a filter are the product-code bounds defaulted.
-        If gPara基本(26).blnWhereFlag Then
+        If gPara基本(C_HINBAN).blnWhereFlag Then
             ' An empty bound is widened: From becomes a single space and To becomes
             ' "zzzzzzzzzzzzzzz", so both ends of the range always hold a value.
             If gstrHINBANFrom.Trim = "" Then
@@ -166,7 +165,7 @@ Partial Public Class mFrm集計明細会社DD
 
             ' Kinds 41 to 49 are skipped entirely, with no progress update, no DoEvents and no
             ' cancel check. Kind 50 is still processed.
-            If (intLoop > 40 And intLoop < C_基本) Then    '2014/01/add
+            If (intLoop > 40 And intLoop < 50) Then    '2014/01/add
                 '----- 処理なし！
             Else
                 pbrsyori.Value = intLoop
@@ -289,7 +288,7 @@ Partial Public Class mFrm集計明細会社DD
 
                     End Select
 
-                    intDATA_Co = fncDATA_Get(intLoop)
+                    Call fncDATA_Get(intLoop)
 
                 End If
             End If
@@ -449,15 +448,14 @@ Partial Public Class mFrm集計明細会社DD
     ''' follows the current basic item 1.
     ''' </summary>
     Private Sub subZAIDY_Set_Syori()
-        Dim w_Bool As Boolean
         'ZAIDYに値をセットする
         With mobjZAIDY
             .mintKAISYA = gintIni会社
             .mintTENPO = gintIni店舗
             .mintTNMTNO = gintIni端末
-            .mintSDate = gPara基本(1).lngFrom
-            .mintEDate = gPara基本(1).lngTo
-            w_Bool = .FncZAIDY_SET_Main()    'add 2012/04/14
+            .mintSDate = gPara基本(C_日付).lngFrom
+            .mintEDate = gPara基本(C_日付).lngTo
+            Call .FncZAIDY_SET_Main()    'add 2012/04/14
         End With
     End Sub
 
@@ -466,17 +464,17 @@ Partial Public Class mFrm集計明細会社DD
     ''' <summary>
     ''' Runs mstrSQL, loads the rows into mdtb明細 and returns its row count, or -1 on failure.
     ''' </summary>
-    Private Function fncDATA_Get(ByVal int取得 As Object) As Integer
+    Private Function fncDATA_Get(ByVal int取得 As Integer) As Integer
         '-----------------------------------------------------------------------------------------
         'Name           ：fncDATA_Get
         'Description    ：
         '
         'ReturnCode     ：取得件数（-1=異常）
         '-----------------------------------------------------------------------------------------
-        Dim mrdr As OracleDataReader
-        Dim lngRec As Integer
+        Dim rdr As OracleDataReader
+        Dim intRec As Integer
 
-        mrdr = Nothing
+        rdr = Nothing
 
         Try
 
@@ -485,29 +483,29 @@ Partial Public Class mFrm集計明細会社DD
                 .Connection = gcnnMate
             End With
 
-            mrdr = gcmdMate.ExecuteReader
+            rdr = gcmdMate.ExecuteReader
 
             ' Load merges this query's rows into those already in mdtb明細, so Rows.Count below is
             ' the running total over all queries so far, not this query's count.
-            mdtb明細.Load(mrdr, LoadOption.PreserveChanges)
+            mdtb明細.Load(rdr, LoadOption.PreserveChanges)
 
-            lngRec = mdtb明細.Rows.Count
+            intRec = mdtb明細.Rows.Count
 
         Catch ex As Exception
             ' On any failure the SQL text is logged and gintRowCo is reset to 0. gblnCancel is
             ' set, which stops the loop in subMain_Syori after this kind, and -1 is returned.
             ' A reader that was opened is closed, so it does not hold the shared connection.
             Call gobjCommDB.psbログ出力ERR("," & gstrPGMID, mstrSQL, Nothing)
-            If mrdr IsNot Nothing Then mrdr.Close()
+            If rdr IsNot Nothing Then rdr.Close()
             gblnCancel = True
             gintRowCo = 0
             Return -1
         End Try
 
         '戻り値を返す
-        mrdr.Close()
+        rdr.Close()
 
-        Return lngRec
+        Return intRec
 
     End Function
 
@@ -601,7 +599,7 @@ Partial Public Class mFrm集計明細会社DD
 
         w_str取得 = mstr取得(int取得)
 
-        For i = 1 To 20
+        For i = 1 To C_明細
             If gPara明細(i).blnGetFlag Then
                 w_str = w_str取得 & mstr明細(i)    'add 2011/02/18
                 ' Cases 4 to 10 are empty and add no column. Because Select Case does not fall
@@ -695,7 +693,7 @@ Partial Public Class mFrm集計明細会社DD
             mstrSQL_Item = mstrSQL_Item & " AND A.MKUBN IN ( 0 , 2 ) " & VBCRLF
         End If
 
-        With gPara基本(1)
+        With gPara基本(C_日付)
             If .blnWhereFlag = True Then
                 ' When basic item 1 is a filter, movements strictly before its From date are read.
                 ' Otherwise the From date itself is included.
@@ -738,7 +736,7 @@ Partial Public Class mFrm集計明細会社DD
 
         w_str取得 = mstr取得(int取得)
 
-        For i = 1 To 20
+        For i = 1 To C_明細
             If gPara明細(i).blnGetFlag Then
                 w_str = w_str取得 & mstr明細(i)    'add 2011/02/18
                 Select Case i
@@ -777,14 +775,10 @@ Partial Public Class mFrm集計明細会社DD
         'Description    ：
         '-----------------------------------------------------------------------------------------
         Dim i As Integer
-        Dim w_str取得 As String
-        Dim w_str As String
 
-        w_str取得 = mstr取得(int取得)
 
-        For i = 1 To 20
+        For i = 1 To C_明細
             If gPara明細(i).blnGetFlag Then
-                w_str = w_str取得 & mstr明細(i)    'add 2011/02/18
                 Select Case i
 
                     '2011/04/09 add start

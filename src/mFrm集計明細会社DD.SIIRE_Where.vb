@@ -1,4 +1,3 @@
-Imports System.Drawing.Printing
 Imports clsCommDB
 Imports clsZAIDY
 Imports clsKMF
@@ -6,18 +5,6 @@ Imports clsSNAME
 
 Partial Public Class mFrm集計明細会社DD
     Inherits System.Windows.Forms.Form
-
-
-
-    '--店選択関連
-
-    '--部門選択用データ格納変数
-
-    '--仕入先選択用データ格納変数
-
-    '--メーカー選択用データ格納変数
-
-    '--分類選択用データ格納変数
 
     ''' <summary>
     ''' Appends one AND condition to mstrSQL_Where for each flagged item in gPara基本, and adds the
@@ -83,9 +70,9 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = 0 And .lngTo >= 9999 Then
                             Else
                                 '追加テーブル
-                                If blnTable(1) = False Then Call subBUMON_Add() ' インナージョイン項目テーブル追加
+                                If blnTable(1) = False Then Call subBUMON_Add() ' 結合テーブル追加
                                 ' For a classification group both B and C are joined, B first.
-                                If blnTable(2) = False Then Call subBUNRI_Add() ' インナージョイン項目テーブル追加
+                                If blnTable(2) = False Then Call subBUNRI_Add() ' 結合テーブル追加
                                 '20170320↓
                                 If .lngFrom = .lngTo Then
                                     ' NVL makes rows with no group compare as 0, so a range
@@ -103,7 +90,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = 0 And .lngTo >= 9999 Then
                             Else
                                 '追加テーブル
-                                If blnTable(1) = False Then Call subBUMON_Add() ' インナージョイン項目テーブル追加
+                                If blnTable(1) = False Then Call subBUMON_Add() ' 結合テーブル追加
                                 '20170320↓
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  NVL(B.GRUP , 0 ) = " & .lngFrom
@@ -170,7 +157,7 @@ Partial Public Class mFrm集計明細会社DD
                         ' the same way.
                         Case 9                                          '分類
                             '追加テーブル
-                            If blnTable(3) = False Then Call subSYOHN_Add() ' インナージョイン項目テーブル追加
+                            If blnTable(3) = False Then Call subSYOHN_Add() ' 結合テーブル追加
                             '20170320↓
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.CLASS , 0 ) = " & .lngFrom
@@ -214,7 +201,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = 0 And .lngTo >= 99 Then
                             Else
                                 '追加テーブル
-                                If blnTable(3) = False Then Call subSYOHN_Add() ' インナージョイン項目テーブル追加
+                                If blnTable(3) = False Then Call subSYOHN_Add() ' 結合テーブル追加
                                 '20170320↓
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.SYUKYU , 0) = " & .lngFrom
@@ -223,11 +210,11 @@ Partial Public Class mFrm集計明細会社DD
                                     mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.SYUKYU , 0 ) BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
                                 End If
                             End If
-                        Case 15                                         'の世話
+                        Case 15                                         'レポート
                             If .lngFrom = 0 And .lngTo >= 9999 Then
                             Else
                                 '追加テーブル
-                                If blnTable(3) = False Then Call subSYOHN_Add() ' インナージョイン項目テーブル追加
+                                If blnTable(3) = False Then Call subSYOHN_Add() ' 結合テーブル追加
                                 '20170320↓
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.REPOT, 0 ) = " & .lngFrom
@@ -240,7 +227,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = 0 And .lngTo >= 99999999 Then
                             Else
                                 '追加テーブル
-                                If blnTable(3) = False Then Call subSYOHN_Add() ' インナージョイン項目テーブル追加
+                                If blnTable(3) = False Then Call subSYOHN_Add() ' 結合テーブル追加
                                 '20170320↓
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.TANABAN, 0 ) = " & .lngFrom
@@ -329,7 +316,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = 0 And .lngTo >= 99 Then
                             Else
                                 '追加テーブル
-                                If blnTable(3) = False Then Call subSYOHN_Add() ' インナージョイン項目テーブル追加
+                                If blnTable(3) = False Then Call subSYOHN_Add() ' 結合テーブル追加
                                 '20170320↓
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.HINKUBN2, 0 ) = " & .lngFrom
@@ -379,9 +366,9 @@ Partial Public Class mFrm集計明細会社DD
                                                             "BETWEEN '" & Replace(gstrSIZENMFrom.Trim.PadRight(1), "'", "''") & "' AND '" & Replace(gstrSIZENMTo.Trim, "'", "''") & "'"
                                 End If
                             End If
-                        Case 34                                         '実綾
+                        Case 34                                         '商品担当者
                             '追加テーブル
-                            If blnTable(3) = False Then Call subSYOHN_Add() ' インナージョイン項目テーブル追加
+                            If blnTable(3) = False Then Call subSYOHN_Add() ' 結合テーブル追加
                             ' Same order as the other items: the equality test first, then the
                             ' full-range test.
                             If .lngFrom = .lngTo Then
@@ -394,7 +381,7 @@ Partial Public Class mFrm集計明細会社DD
                             End If
                         Case 35                                         '日付(荷物の動き)
                             '追加テーブル
-                            If blnTable(3) = False Then Call subSYOHN_Add() ' インナージョイン項目テーブル追加
+                            If blnTable(3) = False Then Call subSYOHN_Add() ' 結合テーブル追加
                             '20170320↓
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.SSDATE , 0 ) = " & .lngFrom
@@ -409,7 +396,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = 0 And .lngTo >= 999 Then
                             Else
                                 '追加テーブル
-                                If blnTable(7) = False Then Call subTENPO_ADD() ' インナージョイン項目テーブル追加
+                                If blnTable(7) = False Then Call subTENPO_ADD() ' 結合テーブル追加
                                 '20170320↓
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  NVL(I.GRUP, 0 ) = " & .lngFrom
@@ -422,7 +409,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = 0 And .lngTo >= 999 Then
                             Else
                                 '追加テーブル
-                                If blnTable(7) = False Then Call subTENPO_ADD() ' インナージョイン項目テーブル追加
+                                If blnTable(7) = False Then Call subTENPO_ADD() ' 結合テーブル追加
                                 '20170320↓
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  NVL(I.GYOUTAICD, 0 ) = " & .lngFrom
@@ -446,7 +433,7 @@ Partial Public Class mFrm集計明細会社DD
                             End If
                         Case 44                             'カレンダー
                             '追加テーブル
-                            If blnTable(3) = False Then Call subSYOHN_Add() ' インナージョイン項目テーブル追加
+                            If blnTable(3) = False Then Call subSYOHN_Add() ' 結合テーブル追加
                             '20170320↓
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.KDATE , 0 ) = " & .lngFrom
@@ -459,7 +446,7 @@ Partial Public Class mFrm集計明細会社DD
                             End If
                         Case 45                             '入数
                             '追加テーブル
-                            If blnTable(3) = False Then Call subSYOHN_Add() ' インナージョイン項目テーブル追加
+                            If blnTable(3) = False Then Call subSYOHN_Add() ' 結合テーブル追加
                             '20170320↓
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.IRISUU , 0 ) = " & .lngFrom
@@ -479,7 +466,7 @@ Partial Public Class mFrm集計明細会社DD
         'IF部門データのZKUBNの扱い
         If gblnBumonZkubnNot2 = True Then
             ' This runs after the loop, so it reuses the B join if item 4 or 5 already added it.
-            If blnTable(1) = False Then Call subBUMON_Add() ' インナージョイン項目テーブル追加
+            If blnTable(1) = False Then Call subBUMON_Add() ' 結合テーブル追加
             ' NVL keeps rows with a null ZKUBN, since they compare as 0. Only rows with ZKUBN = 2
             ' are dropped.
             mstrSQL_Where = mstrSQL_Where & "  AND  NVL(B.ZKUBN , 0 ) !=  2 "

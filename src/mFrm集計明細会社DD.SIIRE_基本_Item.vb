@@ -6,7 +6,7 @@ Partial Public Class mFrm集計明細会社DD
     Inherits System.Windows.Forms.Form
 
 #Region "  SQL Head"   ' ------------------------------------------ subSIIRE_基本
-    Private Sub subSIIRE_基本()                                       '@@@②表示配列作成
+    Private Sub subSIIRE_基本()                                       '表示配列作成
         Dim intCols As Integer
         Dim int基本 As Integer
         ' The upper bound is inclusive, so mintGroup needs mintGROUP_Max + 1 entries. The first
@@ -16,7 +16,8 @@ Partial Public Class mFrm集計明細会社DD
             If intCols > 0 Then mstrSQL_Head &= " , "
             ' Codes in this list write a constant column with no GROUP BY term, so no comma is
             ' added to the group list for them. Any code that adds a group term must stay out
-            ' of this list. The first group term opens GROUP BY.
+            ' of this list. The first group term opens GROUP BY. 47 to 50 are in the list but
+            ' have no Case below, so they write only the select-list comma.
             Select Case int基本
                 Case 2, 12, 13, 17, 18, 20, 21, 22, 23, 24, 25, 38, 39, 40, 41, 42, 43, 44, 45, 47, 48, 49, 50
                 Case Else
@@ -35,11 +36,11 @@ Partial Public Class mFrm集計明細会社DD
                     mstrSQL_Head &= " NVL(C.GRUP,  0 ) AS " & mstr基本(int基本) : mstrSQL_Group &= " NVL(C.GRUP , 0) "         '事業部４け
                     ' Grouping on C.GRUP asks for both the BUMON and BUNRI joins. Each is guarded
                     ' by its blnTable flag so a join is only asked for while its flag is False.
-                    If blnTable(1) = False Then subBUMON_Add()                             'leftJoinの必要なし
+                    If blnTable(1) = False Then subBUMON_Add()
                     If blnTable(2) = False Then subBUNRI_Add()
                 Case 5                                                                                                    '部門コード・名称
                     mstrSQL_Head &= " NVL(B.GRUP,  0 ) AS " & mstr基本(int基本) : mstrSQL_Group &= " NVL(B.GRUP, 0) "         '事業部４け
-                    If blnTable(1) = False Then subBUMON_Add()  'leftJoinの必要なし
+                    If blnTable(1) = False Then subBUMON_Add()
                 Case 6 : mstrSQL_Head &= " NVL(A.BUMON,  0 ) AS " & mstr基本(int基本) : mstrSQL_Group &= " A.BUMON "       '部      門
                 Case 7 : mstrSQL_Head &= " NVL(A.SIIRE,  0 ) AS " & mstr基本(int基本) : mstrSQL_Group &= " A.SIIRE "       '仕入先番号
                 Case 8 : mstrSQL_Head &= " NVL(A.MAKER,  0 ) AS " & mstr基本(int基本) : mstrSQL_Group &= " A.MAKER "       'メーカー
@@ -92,11 +93,11 @@ Partial Public Class mFrm集計明細会社DD
                 ' Store columns come from I, which is added through subTENPO_ADD under the
                 ' blnTable(7) guard.
                 Case 36 : mstrSQL_Head &= " NVL(I.GRUP,  0 ) AS " & mstr基本(int基本) : mstrSQL_Group &= " NVL(I.GRUP,0) "         '業態
-                    If blnTable(7) = False Then subTENPO_ADD()                             'leftJoinの必要なし
+                    If blnTable(7) = False Then subTENPO_ADD()
                 Case 37 : mstrSQL_Head &= " NVL(I.GYOUTAICD,  0 ) AS " & mstr基本(int基本) : mstrSQL_Group &= " NVL(I.GYOUTAICD,0) "         '業態コード
                     If blnTable(7) = False Then subTENPO_ADD()
                 Case 38 To 45 : mstrSQL_Head &= " 0 AS  " & mstr基本(int基本)
-                Case 46                                                                                                   '取引先
+                Case 46                                                                                                   '会社
                     mstrSQL_Head &= " NVL(A.KAISYA,0  ) AS " & mstr基本(int基本) : mstrSQL_Group &= " A.KAISYA "
             End Select
         Next
@@ -114,12 +115,12 @@ Partial Public Class mFrm集計明細会社DD
             Case 16 : mstrSQL_Where = mstrSQL_Where & "  AND A.KUBN  = 3 " : subItemS_通常(int取得)            '調整
         End Select
     End Sub
-    Private Sub subItemS_通常(ByVal int取得 As Integer)            '必要に応じて Sub に書き換え -  通常時 数量 金額
+    Private Sub subItemS_通常(ByVal int取得 As Integer)            '通常時 数量 金額
         Dim int明細 As Integer
         Dim str別 As String
         str別 = mstr取得(int取得)                                                 '仕入 or  売上
-        ' gPara明細 and mstr明細 are read at indexes 1 to 20, so both need at least 21 elements.
-        For int明細 = 1 To 20
+        ' gPara明細 and mstr明細 are read at indexes 1 to C_明細, so both need at least C_明細 + 1 elements.
+        For int明細 = 1 To C_明細
             If gPara明細(int明細).blnGetFlag = True Then
                 ' The alias joins the category prefix from mstr取得 to the item name. This keeps
                 ' aliases apart when the same item is summed for different categories.

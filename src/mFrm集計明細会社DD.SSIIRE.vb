@@ -3,15 +3,7 @@ Option Explicit On
 
 Partial Public Class mFrm集計明細会社DD
 	Inherits System.Windows.Forms.Form
-	
-	
-	
-	
-	' *********************************************
-	'     メンバー変数
-	' *********************************************
-	
-	
+
 	' *********************************************
 	'     仕入先・部門・プロパティ
 	' *********************************************
@@ -60,8 +52,8 @@ Partial Public Class mFrm集計明細会社DD
 			End If
 			
 			' Each stock row is tied to the store in Z and counts only after Z.STDATE. Together
-			' with the i = 1 bound in subSSIIRE_Where, this gives the date window (STDATE,
-			' lngFrom].
+			' with the i = C_日付 bound in subSSIIRE_Where, this gives the date window (STDATE,
+			' lngFrom], or (STDATE, lngFrom) when gPara基本(C_日付).blnWhereFlag is True.
 			mstrSQL_Where = mstrSQL_Where & "  AND  A.TENPO  =  Z.TTENPO "
 			mstrSQL_Where = mstrSQL_Where & "  AND  A.DDATE >  Z.STDATE "
 			
@@ -144,7 +136,7 @@ Partial Public Class mFrm集計明細会社DD
 			With gPara基本(i)
 				' The date bound is added whether or not blnWhereFlag is set. The flag only picks
 				' the operator: True gives a strict "<" and False gives "<=".
-				If i = 1 Then
+				If i = C_日付 Then
 					If .blnWhereFlag = True Then mstrSQL_Where = mstrSQL_Where & "  AND  A.DDATE  < " & .lngFrom
 					If .blnWhereFlag = False Then mstrSQL_Where = mstrSQL_Where & "  AND  A.DDATE  <= " & .lngFrom
 				End If
@@ -251,9 +243,7 @@ Partial Public Class mFrm集計明細会社DD
 							If .lngFrom = .lngTo Then
 								mstrSQL_Where = mstrSQL_Where & "  AND  A.JAN   = " & .lngFrom
 							Else
-								' The upper bound is written with "#" as a Double so that it can
-								' hold 13 digits.
-								If Not (.lngFrom = 0 And .lngTo >= 9999999999999#) Then
+								If Not (.lngFrom = 0 And .lngTo >= 9999999999999) Then
 									mstrSQL_Where = mstrSQL_Where & "  AND  A.JAN   BETWEEN " & .lngFrom & " AND " & .lngTo
 								End If
 							End If
@@ -261,7 +251,7 @@ Partial Public Class mFrm集計明細会社DD
 							If .lngFrom = .lngTo Then
 								mstrSQL_Where = mstrSQL_Where & "  AND  A.TANTO = " & .lngFrom
 							Else
-								If Not (.lngFrom = 0 And .lngTo >= 9999999999999#) Then
+								If Not (.lngFrom = 0 And .lngTo >= 9999999999999) Then
 									mstrSQL_Where = mstrSQL_Where & "  AND  A.TANTO BETWEEN " & .lngFrom & " AND " & .lngTo
 								End If
 							End If
@@ -413,7 +403,7 @@ Partial Public Class mFrm集計明細会社DD
 							If .lngFrom = .lngTo Then
 								mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.TANTO , 0 ) = " & .lngFrom
 							Else
-								If Not (.lngFrom = 0 And .lngTo >= 9999999999999#) Then
+								If Not (.lngFrom = 0 And .lngTo >= 9999999999999) Then
 									mstrSQL_Where = mstrSQL_Where & "  AND  NVL(D.TANTO , 0 ) BETWEEN " & .lngFrom & " AND " & .lngTo
 								End If
 							End If

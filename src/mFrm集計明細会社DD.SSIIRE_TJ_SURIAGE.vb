@@ -17,7 +17,7 @@ Partial Public Class mFrm集計明細会社DD
         ' 備考      :なし
         '********************************************************************
 
-        'テーブルチェック_ヒントの初期化
+        'テーブルチェックの初期化
         Call subTable_Chk_Clear()
 
         '変数の初期化
@@ -43,7 +43,7 @@ Partial Public Class mFrm集計明細会社DD
         mstrSQL_Head = mstrSQL_Head & " FROM " & vbNewLine
 
 
-        'ここでF_ListをGourpはじめから
+        '内側 SELECT (T) の作成
         mstrSQL_Item = ""
         mstrSQL_From = ""
         mstrSQL_Where = ""
@@ -89,7 +89,7 @@ Partial Public Class mFrm集計明細会社DD
 
         ' lngFrom of the first basic item is the upper date limit. With lngFrom = N, blnWhereFlag
         ' True stops before N and False includes N.
-        With gPara基本(1)
+        With gPara基本(C_日付)
             If .blnWhereFlag = True Then
                 mstrSQL_Item = mstrSQL_Item & " AND A.DDATE < " & .lngFrom & vbNewLine
             Else
@@ -107,7 +107,6 @@ Partial Public Class mFrm集計明細会社DD
 
         mstrSQL_Item = mstrSQL_Item & " ) T " & vbNewLine
 
-        '74
         mstrSQL_From1 = ""
         mstrSQL_From1 = "  ,( SELECT NVL(S.TTENPO,0) AS TKTENPO , NVL(S.TJAN,0) AS TKJAN " & vbNewLine
         mstrSQL_From1 = mstrSQL_From1 & "    FROM TANAKAN S " & vbNewLine
@@ -306,9 +305,9 @@ Partial Public Class mFrm集計明細会社DD
 
         strTitle = mstr取得(int取得)
 
-        ' gPara明細 must hold index 20. The inner column for each item comes from subSSIIRE_ITEM_TJ1
+        ' gPara明細 must hold index C_明細. The inner column for each item comes from subSSIIRE_ITEM_TJ1
         ' under the same flag, and its name must match the T column summed here.
-        For i = 1 To 20
+        For i = 1 To C_明細
             If gPara明細(i).blnGetFlag = True Then
                 Dim str項目 As String
                 str項目 = strTitle & mstr明細(i)
@@ -448,14 +447,10 @@ Partial Public Class mFrm集計明細会社DD
     ''' </summary>
     Private Sub subSSIIRE_ITEM_TJ1(ByVal int取得 As Integer)
         Dim i As Integer
-        Dim strTitle As String
 
-        strTitle = mstr取得(int取得)
 
-        For i = 1 To 20
+        For i = 1 To C_明細
             If gPara明細(i).blnGetFlag = True Then
-                Dim str項目 As String
-                str項目 = strTitle & mstr明細(i)
                 Select Case i
                     Case 1 : mstrSQL_Item = mstrSQL_Item & " ,NVL(A.KOSU   ,0 ) AS TKOSU "
                     Case 2 : mstrSQL_Item = mstrSQL_Item & " ,NVL(A.DKEI   ,0 ) AS TDKEI "
@@ -500,7 +495,7 @@ Partial Public Class mFrm集計明細会社DD
             mstrSQL_Head = " SELECT "
 
 
-            're9  (明細項目の選択)
+            'ヒント
             mstrSQL_Head = mstrSQL_Head & gParaヒント(4).strHinto
 
             'そして、抽出処理

@@ -6,10 +6,6 @@ Imports clsSNAME
 Partial Public Class mFrm集計明細会社DD
     Inherits Form
 
-    '自由入力型
-
-
-
     ''' <summary>
     ''' Appends one "  AND ..." condition per active filter to mstrSQL_Where and never clears
     ''' it. The caller must reset it and supply a WHERE with at least one condition before
@@ -24,11 +20,11 @@ Partial Public Class mFrm集計明細会社DD
                 ' Item 1 is the date limit and is added whether or not its flag is set; the
                 ' flag only picks the operator. Only lngFrom is used: From 100 gives DDATE <
                 ' 100 with the flag and DDATE <= 100 without it.
-                If i = 1 Then
+                If i = C_日付 Then
                     If .blnWhereFlag = True Then
-                        mstrSQL_Where = mstrSQL_Where + "  AND  A.DDATE  < " & CStr(.lngFrom)
+                        mstrSQL_Where = mstrSQL_Where & "  AND  A.DDATE  < " & CStr(.lngFrom)
                     Else
-                        mstrSQL_Where = mstrSQL_Where + "  AND  A.DDATE  <= " & CStr(.lngFrom)
+                        mstrSQL_Where = mstrSQL_Where & "  AND  A.DDATE  <= " & CStr(.lngFrom)
                     End If
                 End If
                 ' Items 2, 17, 18, 20 to 25, 31 and 38 to 50 have no branch, so setting their
@@ -52,7 +48,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where += "  AND  A.TENPO = " & CStr(.lngFrom)
                                 Else
-                                    '全部指定(初期時)の時、printLINEへの追加を省略する
+                                    '全部指定(初期時)の時、条件の追加を省略する
                                     If .lngFrom = 0 And .lngTo >= 999999 Then
 
                                     Else
@@ -105,7 +101,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where += "  AND  A.BUMON = " & CStr(.lngFrom)
                                 Else
-                                    '全部指定(初期時)の時、printLINEへの追加を省略する
+                                    '全部指定(初期時)の時、条件の追加を省略する
                                     If .lngFrom = 0 And .lngTo >= 9999 Then
 
                                     Else
@@ -121,7 +117,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where += "  AND  A.SIIRE = " & CStr(.lngFrom)
                                 Else
-                                    '全部指定(初期時)の時、printLINEへの追加を省略する
+                                    '全部指定(初期時)の時、条件の追加を省略する
                                     If .lngFrom = 0 And .lngTo >= 999999 Then
 
                                     Else
@@ -137,7 +133,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where += "  AND  A.MAKER = " & CStr(.lngFrom)
                                 Else
-                                    '全部指定(初期時)の時、printLINEへの追加を省略する
+                                    '全部指定(初期時)の時、条件の追加を省略する
                                     If .lngFrom = 0 And .lngTo >= 999999999 Then
 
                                     Else
@@ -167,7 +163,7 @@ Partial Public Class mFrm集計明細会社DD
                                 ' however high, still adds BETWEEN.
                                 mstrSQL_Where += "  AND  A.JAN   = " & CStr(.lngFrom)
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If .lngFrom = 0 And .lngTo >= 9999999999999 Then
 
                                 Else
@@ -179,7 +175,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where += "  AND  A.TANTO = " & CStr(.lngFrom)
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If .lngFrom = 0 And .lngTo >= 9999999999999 Then
 
                                 Else
@@ -192,7 +188,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where += "  AND  A.KYAKU = " & CStr(.lngFrom)
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If .lngFrom = 0 And .lngTo >= 9999999999999 Then
 
                                 Else
@@ -205,7 +201,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where += "  AND  A.KYKSO = " & CStr(.lngFrom)
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If .lngFrom = 0 And .lngTo >= 999 Then
 
                                 Else
@@ -261,7 +257,7 @@ Partial Public Class mFrm集計明細会社DD
                                 ' Here the all-range limit is 0 to 9.
                                 mstrSQL_Where += "  AND  A.ITAK = " & CStr(.lngFrom)
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If .lngFrom = 0 And .lngTo >= 9 Then
 
                                 Else
@@ -289,7 +285,7 @@ Partial Public Class mFrm集計明細会社DD
                             If gstrHINBANFrom.Trim() = gstrHINBANTo.Trim() Then
                                 mstrSQL_Where += "  AND  A.HINBAN = " & "'" & gstrHINBANFrom.Trim().Replace("'", "''") & "'"
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If gstrHINBANFrom.Trim() = "" And gstrHINBANTo.Trim() = "zzzzzzzzzzzzzzz" Then
 
                                 Else
@@ -306,7 +302,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where += "  AND  A.COLONO = " & CStr(.lngFrom)
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If .lngFrom = 0 And .lngTo >= 9999 Then
 
                                 Else
@@ -318,7 +314,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where += "  AND  A.SIZENO = " & CStr(.lngFrom)
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If .lngFrom = 0 And .lngTo >= 9999 Then
 
                                 Else
@@ -333,7 +329,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where += "  AND  A.KISETU = " & CStr(.lngFrom)
                                 Else
-                                    '全部指定(初期時)の時、printLINEへの追加を省略する
+                                    '全部指定(初期時)の時、条件の追加を省略する
                                     If .lngFrom = 0 And .lngTo >= 9999 Then
 
                                     Else
@@ -362,7 +358,7 @@ Partial Public Class mFrm集計明細会社DD
                             If gstrCOLORNMFrom.Trim() = gstrCOLORNMTo.Trim() Then
                                 mstrSQL_Where += "  AND  A.COLOR = " & "'" & gstrCOLORNMFrom.Trim().Replace("'", "''") & "'"
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If gstrCOLORNMFrom.Trim() = "" And gstrCOLORNMTo.Trim() = "zzzzzzzzzz" Then
 
                                 Else
@@ -376,7 +372,7 @@ Partial Public Class mFrm集計明細会社DD
                             If gstrSIZENMFrom.Trim() = gstrSIZENMTo.Trim() Then
                                 mstrSQL_Where += "  AND  A.SSIZE = " & "'" & gstrSIZENMFrom.Trim().Replace("'", "''") & "'"
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If gstrSIZENMFrom.Trim() = "" And gstrSIZENMTo.Trim() = "zzzzzzzzzz" Then
 
                                 Else
@@ -392,7 +388,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where += "  AND  NVL(D.TANTO , 0 ) = " & CStr(.lngFrom)
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If .lngFrom = 0 And .lngTo >= 9999999999999 Then
 
                                 Else
@@ -407,7 +403,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where += "  AND  NVL(D.SSDATE , 0 ) = " & CStr(.lngFrom)
                             Else
-                                '全部指定(初期時)の時、printLINEへの追加を省略する
+                                '全部指定(初期時)の時、条件の追加を省略する
                                 If .lngFrom = 0 And .lngTo >= 99999999 Then
 
                                 Else

@@ -1,8 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports VB = Microsoft.VisualBasic
-Imports System.Data.OleDb
 Imports clsKMF
 Imports clsSNAME
 Imports clsZAIDY
@@ -20,10 +18,6 @@ Partial Public Class mFrm集計明細会社DD
 '
 '========================================================================================
 
-    '-------------------  変数定数の定義   --------------------------
-
-    '-------------------  共通変数の定義   ---------------------------
-
     '10.00 ADD -----------------------------------------------------------------------------------
     Private Sub subMake_SQL_SYOHN(ByVal int取得 As Integer)
         ' All SQL parts are shared fields, reset here on each build. A later build overwrites the
@@ -33,7 +27,7 @@ Partial Public Class mFrm集計明細会社DD
         mstrSQL_Head = mstrSQL_Head & gParaヒント(0).strHinto                   'VER6.00
         ' The item list opens with a blank and every item starts with a comma, so A.CD must stay
         ' the first selected column.
-        mstrSQL_Head = mstrSQL_Head & " NVL(A.CD,  0 ) AS  " & mstr基本(10)     'VER6.00
+        mstrSQL_Head = mstrSQL_Head & " NVL(A.CD,  0 ) AS  " & mstr基本(C_商品)     'VER6.00
 
         mstrSQL_Item = " "
 
@@ -76,25 +70,24 @@ Partial Public Class mFrm集計明細会社DD
     '10.00　ADD  商品情報　Item作成
     '----------------------------------------------------------------------
     '機能：Item作成（SELECT文）
-    '引数：ARG1 - 処理期間
+    '引数：ARG1 - 取得種類 (gPara取得/mstr取得 の番号)
     '----------------------------------------------------------------------
     Private Sub subSYOHN_Item(ByVal int取得 As Integer)
 
         Dim i As Integer                    'FOR Ｎｏｗ
         Dim strWKmei As String              'ｾﾚｸﾄ項目別名ワーク
-        Dim strWK取得 As String             '当期,前期ワーク
+        Dim strWK取得 As String             '取得種類の別名接頭辞
 
 
         ' int取得 must be a valid index into mstr取得.
-        strWK取得 = mstr取得(int取得)       '当期,前期
+        strWK取得 = mstr取得(int取得)       '取得種類の別名接頭辞
 
-        ' gPara明細 and mstr明細 must hold entries 1 to 20. Indexes 10 to 13 and 17 add no column. The
+        ' gPara明細 and mstr明細 must hold entries 1 to C_明細. Indexes 10 to 13 and 17 add no column. The
         ' product code is already selected in the head as the grouping key.
-        For i = 1 To 20
+        For i = 1 To C_明細
             If gPara明細(i).blnGetFlag = True Then
-                ' The alias is the period prefix plus the item name. For example, int取得 = 1 takes
-                ' mstr取得(1), the current-period prefix in the 0 to 3 scheme described on the stock
-                ' builder.
+                ' The alias is the kind prefix mstr取得(int取得) plus the item name. Here int取得 is 70,
+                ' so the prefix is "SYOHN".
                 strWKmei = strWK取得 & mstr明細(i)
 
                 Select Case i
@@ -452,7 +445,7 @@ Partial Public Class mFrm集計明細会社DD
 
     '----------------------------------------------------------------------
     '機能：サブルーチンSQL作成（SELECT文）
-    '引数：ARG1 - 実行種類　(0:キー　1:当期　2:前期　3:前前期)
+    '引数：ARG1 - 取得種類 (1)
     '戻値：mstrSQL  作成SELECT文
     '備考： 在庫テープ情報から在庫金額・数量の集計(在庫情報種類 ZD8に対する設定 その2)
     '       棚卸マスターから、棚卸金額・数量の集計(棚卸  KM8棚卸（ＭＮＴ_TZ）) 10.00 ！！！

@@ -1,9 +1,6 @@
 Partial Public Class mFrm集計明細会社DD
     Inherits System.Windows.Forms.Form
 
-    '総合用
-
-
     '基本情報構造体の定義
     Structure 基本項目
         ''' <summary>
@@ -187,7 +184,7 @@ Partial Public Class mFrm集計明細会社DD
                     Case 11    'ロットNO開始
                         '先でチェックする
                     Case 12    'ロットNO終了
-                    ' Indexes 12 to 14, 17, 18, 20 to 25 and 31 have empty cases, so their flags
+                    ' Indexes 11 to 14, 17, 18, 20 to 25 and 31 have empty cases, so their flags
                     ' add nothing here.
                     Case 13    '検収元帳番号開始
                     Case 14    '検収元帳番号終了

@@ -4,10 +4,6 @@ Partial Public Class mFrm集計明細会社DD
 
     ''2003/05/23 棚卸条件追加↓
 
-
-
-    ''テーブル作成フラグ
-
     ''' <summary>
     ''' Appends one AND clause to mstrSQL_Where for each flagged item, so mstrSQL_Where must
     ''' already start with a WHERE. Most numeric items follow one pattern. From = To gives an
@@ -16,7 +12,6 @@ Partial Public Class mFrm集計明細会社DD
     ''' </summary>
     Private Sub subTANAAll_Where()
 
-        Dim lngDATETIME As Long
         Dim lngDATETIME_S As Long
         Dim lngDATETIME_E As Long
 
@@ -32,7 +27,7 @@ Partial Public Class mFrm集計明細会社DD
 
                         ' Item 2 folds the date into its own date-and-time range, so a
                         ' separate date test here would be redundant.
-                        If gPara基本(2).blnWhereFlag = True Then
+                        If gPara基本(C_時間).blnWhereFlag = True Then
                             Exit Select
                         End If
 
@@ -49,14 +44,14 @@ Partial Public Class mFrm集計明細会社DD
 
                         ' The time range is applied only together with item 1. If item 1 is
                         ' not flagged, item 2 adds no condition at all.
-                        If gPara基本(1).blnWhereFlag = True Then
+                        If gPara基本(C_日付).blnWhereFlag = True Then
                             ' Date and time are packed into one number so that a range can
                             ' cross midnight. Example: date 5 with time 123000 gives 5123000.
                             ' Times must stay below 1000000, or they run into the next date.
                             ' An 8-digit date times 1000000 still fits easily in Long.
-                            lngDATETIME_S = gPara基本(1).lngFrom * 1000000 + gPara基本(int番号).lngFrom
+                            lngDATETIME_S = gPara基本(C_日付).lngFrom * 1000000 + gPara基本(int番号).lngFrom
 
-                            lngDATETIME_E = gPara基本(1).lngTo * 1000000 + gPara基本(int番号).lngTo
+                            lngDATETIME_E = gPara基本(C_日付).lngTo * 1000000 + gPara基本(int番号).lngTo
 
                             mstrSQL_Where = mstrSQL_Where & "  AND  (A.SDATE * 1000000) + A.STIME " & " BETWEEN " & lngDATETIME_S & " AND " & lngDATETIME_E
                         End If
@@ -263,7 +258,7 @@ Partial Public Class mFrm集計明細会社DD
                         End If
 
                     Case 18    '行番号 / 行№
-                    Case 19    '頁番号 / 頁№
+                    Case 19    '扱区分
 
                         ' Item 19 filters on D.ITAK, and its all-nines value is only 9.
                         If gPara基本(int番号).lngFrom = 0 And gPara基本(int番号).lngTo >= 9 Then

@@ -4,8 +4,6 @@ Option Explicit On
 Partial Public Class mFrm集計明細会社DD
     Inherits System.Windows.Forms.Form
 
-    'クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！
-    'クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！クリア！
 
     '2:BUMON B ,BUNRI C  12:BUMON X ,BUNRI R
 
@@ -30,7 +28,7 @@ Partial Public Class mFrm集計明細会社DD
                             ' When the time filter is also on, the date goes into the combined
                             ' date-and-time range built under case 2, so it is left out here to
                             ' avoid a second, looser condition on Y.SDATE.
-                            If gPara基本(2).blnWhereFlag = True Then
+                            If gPara基本(C_時間).blnWhereFlag = True Then
                                 Exit Select
                             End If
                             If .lngFrom = .lngTo Then
@@ -48,13 +46,13 @@ Partial Public Class mFrm集計明細会社DD
                         Case 2
                             ' The time filter only applies together with the date filter. If the
                             ' date is not flagged, nothing is added for the time.
-                            If gPara基本(1).blnWhereFlag = True Then
+                            If gPara基本(C_日付).blnWhereFlag = True Then
                                 ' Date and time are packed into one number so a range can start
                                 ' and end partway through a day. The factor leaves six digits for
                                 ' the time, so STIME must stay below 1000000. Example: date
                                 ' 10000000 and time 93000 give 10000000093000.
-                                lng開始 = CLng(gPara基本(1).lngFrom * 1000000) + (.lngFrom)        '「0」が有効なので
-                                lng終了 = CLng(gPara基本(1).lngTo * 1000000) + (.lngTo)
+                                lng開始 = gPara基本(C_日付).lngFrom * 1000000 + .lngFrom        '「0」が有効なので
+                                lng終了 = gPara基本(C_日付).lngTo * 1000000 + .lngTo
                                 ' The column side uses the same packing as the bounds, so both
                                 ' ends are compared on one scale.
                                 mstrSQL_Where = mstrSQL_Where & "  AND  (Y.SDATE * 1000000) + Y.STIME " & " BETWEEN " & CStr(lng開始) & " AND " & CStr(lng終了)
@@ -77,7 +75,7 @@ Partial Public Class mFrm集計明細会社DD
                                 End If
                             End If
                             '------------------------------------------------------------------------------------
-                            ' /ヒント/店舗グループ
+                            ' 分類グループ
                         Case 4
                             ' A full range (0 to 9999 or more) leaves before any join is added, so
                             ' the extra tables only appear when they actually filter.
@@ -114,7 +112,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  Y.BUMON = " & CStr(.lngFrom)
                                 Else
-                                    If Not (.lngFrom = 0 And .lngTo >= 10000 - 1) Then
+                                    If Not (.lngFrom = 0 And .lngTo >= 9999) Then
                                         mstrSQL_Where = mstrSQL_Where & "  AND  Y.BUMON" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
                                     End If
                                 End If
@@ -128,7 +126,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  Y.SIIRE = " & CStr(.lngFrom)
                                 Else
-                                    If Not (.lngFrom = 0 And .lngTo >= 1000000 - 1) Then
+                                    If Not (.lngFrom = 0 And .lngTo >= 999999) Then
                                         mstrSQL_Where = mstrSQL_Where & "  AND  Y.SIIRE" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
                                     End If
                                 End If
@@ -142,7 +140,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  Y.MAKER = " & CStr(.lngFrom)
                                 Else
-                                    If Not (.lngFrom = 0 And .lngTo >= 1000000000 - 1) Then
+                                    If Not (.lngFrom = 0 And .lngTo >= 999999999) Then
                                         mstrSQL_Where = mstrSQL_Where & "  AND  Y.MAKER" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
                                     End If
                                 End If
@@ -154,14 +152,13 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where = mstrSQL_Where & "  AND  NVL(Q.CLASS , 0 ) = " & CStr(.lngFrom)
                             Else
-                                If Not (.lngFrom = 0 And .lngTo >= 10000 - 1) Then
+                                If Not (.lngFrom = 0 And .lngTo >= 9999) Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  NVL(Q.CLASS , 0 )" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
                                 End If
                             End If
                             '------------------------------------------------------------------------------------
                             ' /基本情報/JANコード　　棚卸は「教育用マスタの」なので要注意
                         Case 10
-                            '■■教育用マスタのJANコードに変更
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where = mstrSQL_Where & "  AND  Y.JAN   = " & CStr(.lngFrom)
                             Else
@@ -235,7 +232,7 @@ Partial Public Class mFrm集計明細会社DD
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where = mstrSQL_Where & "  AND  Y.ITAK = " & CStr(.lngFrom)
                             Else
-                                If Not (.lngFrom = 0 And .lngTo >= 10 - 1) Then
+                                If Not (.lngFrom = 0 And .lngTo >= 9) Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  Y.ITAK" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
                                 End If
                             End If
@@ -312,7 +309,7 @@ Partial Public Class mFrm集計明細会社DD
                                 If .lngFrom = .lngTo Then
                                     mstrSQL_Where = mstrSQL_Where & "  AND  Y.KISETU = " & CStr(.lngFrom)
                                 Else
-                                    If Not (.lngFrom = 0 And .lngTo >= 10000 - 1) Then
+                                    If Not (.lngFrom = 0 And .lngTo >= 9999) Then
                                         mstrSQL_Where = mstrSQL_Where & "  AND  Y.KISETU" & " BETWEEN " & CStr(.lngFrom) & " AND " & CStr(.lngTo)
                                     End If
                                 End If
@@ -352,7 +349,7 @@ Partial Public Class mFrm集計明細会社DD
                             End If
 
                             '------------------------------------------------------------------------------------
-                            ' /部門マスタ/担当者の属する部門
+                            ' 商品担当者
                         Case 34
                             If blnTable(3) = False Then subTanaSYOHN_Add()
                             If .lngFrom = .lngTo Then
@@ -363,7 +360,7 @@ Partial Public Class mFrm集計明細会社DD
                                 End If
                             End If
                             '------------------------------------------------------------------------------------
-                            ' /部門マスタ/部門グループコード
+                            ' 販売日付
                         Case 35
                             If blnTable(3) = False Then subTanaSYOHN_Add()
                             If .lngFrom = .lngTo Then
@@ -376,7 +373,7 @@ Partial Public Class mFrm集計明細会社DD
 
                             '------------------------------------------------------------------------------------
                         Case 36
-                            If .lngFrom = 0 And .lngTo >= 1000 - 1 Then Exit Select
+                            If .lngFrom = 0 And .lngTo >= 999 Then Exit Select
                             If blnTable(7) = False Then subTENPO_ADD()
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where = mstrSQL_Where & "  AND  NVL(I.GRUP, 0 ) = " & CStr(.lngFrom)
@@ -385,7 +382,7 @@ Partial Public Class mFrm集計明細会社DD
                             End If
                             '------------------------------------------------------------------------------------
                         Case 37
-                            If .lngFrom = 0 And .lngTo >= 1000 - 1 Then Exit Select
+                            If .lngFrom = 0 And .lngTo >= 999 Then Exit Select
                             If blnTable(7) = False Then subTENPO_ADD()
                             If .lngFrom = .lngTo Then
                                 mstrSQL_Where = mstrSQL_Where & "  AND  NVL(I.GYOUTAICD, 0 ) = " & CStr(.lngFrom)
@@ -473,8 +470,8 @@ Partial Public Class mFrm集計明細会社DD
         ' The hint text is placed directly after SELECT and before the first column. It must end
         ' in a way that lets the column list follow.
         mstrSQL_Head = mstrSQL_Head & gParaヒント(0).strHinto
-        mstrSQL_Head = mstrSQL_Head & "  NVL(A.TENPO,  0 ) AS  " & mstr基本(3)
-        mstrSQL_Head = mstrSQL_Head & " ,NVL(A.CD   ,  0 ) AS  " & mstr基本(10)
+        mstrSQL_Head = mstrSQL_Head & "  NVL(A.TENPO,  0 ) AS  " & mstr基本(C_店舗)
+        mstrSQL_Head = mstrSQL_Head & " ,NVL(A.CD   ,  0 ) AS  " & mstr基本(C_商品)
 
 
         mstrSQL_Item = " "

@@ -1,9 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports clsKMF.clsKMF
-Imports clsSNAME.clsSNAME
-Imports clsZAIDY.clsZAIDY
 
 Partial Public Class mFrm集計明細会社DD
     Inherits System.Windows.Forms.Form
@@ -13,26 +10,26 @@ Partial Public Class mFrm集計明細会社DD
     ''' </summary>
     Private Sub subTableName_SET()
 
-		mstr基本(1) = "GDATE"             '年月日(カレンダー)
-		mstr基本(2) = "GTIME"             '時間帯
-		mstr基本(3) = "GTENPO"            '店舗
-		mstr基本(4) = "GDBNRI"            '店番
-		mstr基本(5) = "GBUNRI"            '部門
-		mstr基本(6) = "GBUMON"             '仕入先
-		mstr基本(7) = "GSIIRE"             'メーカー
-		mstr基本(8) = "GMAKER"            '品種 
-		mstr基本(9) = "GCLASS"            '規格
-		mstr基本(10) = "GSYOHN"            '商品 
+		mstr基本(C_日付) = "GDATE"             '年月日(カレンダー)
+		mstr基本(C_時間) = "GTIME"             '時間帯
+		mstr基本(C_店舗) = "GTENPO"            '店舗
+		mstr基本(C_大分) = "GDBNRI"            '大分類
+		mstr基本(C_分類) = "GBUNRI"            '分類
+		mstr基本(C_部門) = "GBUMON"             '部門
+		mstr基本(C_仕入) = "GSIIRE"             '仕入先
+		mstr基本(C_メー) = "GMAKER"            'メーカー 
+		mstr基本(C_クラ) = "GCLASS"            '品種
+		mstr基本(C_商品) = "GSYOHN"            '商品 
 		mstr基本(C_担当) = "GTANTO"            '担当
 		mstr基本(C_顧客) = "GKAYKU"            '顧客
 		mstr基本(C_客層) = "GKYKSO"            '客層
 		mstr基本(C_酒級) = "GSYUKYU"           '酒級
 		mstr基本(C_予１) = "GREPORT"           '(予備)           
-		mstr基本(16) = "GTANA"             '年月（棚）
+		mstr基本(C_棚番) = "GTANA"             '年月（棚）
 		mstr基本(C_端末番号) = "GHTNO"             '端末番号
 		mstr基本(C_時間帯) = "GTZONE"            '時間帯
 		mstr基本(C_予５) = "GITAKU"            '委託区分 
-		mstr基本(20) = "GREGNO"            '棚卸連番
+		mstr基本(C_予６) = "GREGNO"            '棚卸連番
 		mstr基本(21) = "GURKIN"            '売上先番号
 		mstr基本(22) = "GCHIKU"            '地区
 		mstr基本(23) = "GTYMD"             '年月日（取引日）
@@ -76,15 +73,15 @@ Partial Public Class mFrm集計明細会社DD
 		mstr明細(8) = "_RITU"       '率
 		mstr明細(9) = "_DKEIN"      '一般売上計
 		mstr明細(10) = "_UKEIN"      '一般売上粗利計
-		mstr明細(C_担当) = "_UNEBIK"    '値引
-		mstr明細(C_顧客) = "_URKEIS"    '売上粗利計
-		mstr明細(C_客層) = "_KOSU_S"    '個数
-		mstr明細(C_酒級) = "_DKEI_S"    '金額(売上
-		mstr明細(C_予１) = "_UKEI_S"    '売上計
+		mstr明細(11) = "_UNEBIK"    '値引
+		mstr明細(12) = "_URKEIS"    '売上粗利計
+		mstr明細(13) = "_KOSU_S"    '個数
+		mstr明細(14) = "_DKEI_S"    '金額(売上
+		mstr明細(15) = "_UKEI_S"    '売上計
 		mstr明細(16) = "_URKEI_S"   '売上粗利計
-		mstr明細(C_端末番号) = "       "      '宣伝費
-		mstr明細(C_時間帯) = "_COUNT"     'カウント
-		mstr明細(C_予５) = "_HINBAN"    '品番 
+		mstr明細(17) = "       "      '宣伝費
+		mstr明細(18) = "_COUNT"     'カウント
+		mstr明細(19) = "_HINBAN"    '品番 
 		mstr明細(20) = "_NAME"    '名称
 
 
@@ -98,15 +95,15 @@ Partial Public Class mFrm集計明細会社DD
 		mstr取得(8) = "SSIR"       '移動原価金額_内移動
 		mstr取得(9) = "SSIR_N"     '調整金額  
 		mstr取得(10) = "SIDO"       '移動原価金額_計
-		mstr取得(C_担当) = "SURI"       '仕入原価金額_売上分 
-		mstr取得(C_顧客) = "SURI_N"     '仕入原価金額_売上外 
-		mstr取得(C_客層) = "SIR_B"      '売上原価金額_売上分 
-		mstr取得(C_酒級) = "SIR"        '売上原価金額_内移動分
-		mstr取得(C_予１) = "SIR_H"      '売上原価金額_返品  
+		mstr取得(11) = "SURI"       '仕入原価金額_売上分 
+		mstr取得(12) = "SURI_N"     '仕入原価金額_売上外 
+		mstr取得(13) = "SIR_B"      '売上原価金額_売上分 
+		mstr取得(14) = "SIR"        '売上原価金額_内移動分
+		mstr取得(15) = "SIR_H"      '売上原価金額_返品  
 		mstr取得(16) = "SIR_N"      '売上原価金額_売上外 
-		mstr取得(C_端末番号) = "IDO_O"      '数量_移動出  
-		mstr取得(C_時間帯) = "IDO_I"      '数量_移動入  
-		mstr取得(C_予５) = "FUR_O"      '数量_不良出  
+		mstr取得(17) = "IDO_O"      '数量_移動出  
+		mstr取得(18) = "IDO_I"      '数量_移動入  
+		mstr取得(19) = "FUR_O"      '数量_不良出  
 		mstr取得(20) = "FUR_I"      '数量_不良入  
 		mstr取得(21) = "BFUR_O"     '今回不良数量_出
 		mstr取得(22) = "BFUR_I"     '今回不良数量_入
@@ -137,7 +134,7 @@ Partial Public Class mFrm集計明細会社DD
 		mstr取得(47) = "TOT7"         '計7
 		mstr取得(48) = "TOT8"         '計8
 		mstr取得(49) = "TOT9"         '計9
-		mstr取得(C_基本) = "    "         '基本
+		mstr取得(50) = "    "         '基本
 		mstr取得(51) = "URIALL"       '売上売価 
 		mstr取得(52) = "URIALL_S"     '売上売価_除消費税
 		mstr取得(53) = "SIRALL"       '仕入 
@@ -187,7 +184,7 @@ Partial Public Class mFrm集計明細会社DD
         gblnTanaJanFlag = False            '商品による棚卸処理　TRUE:共有ON:ON
         gblnCCD_To_KYAKU = True            '客=担当コード
         gblnAllTenpoOnly = False            '全店舗グループにより処理中はTRUE
-        gintH_Type = 0            '品種取得区分 ( 0 -- カテゴリー , 1 -- マスタ品番 )
+        gintH_Type = 0            '日付区分 ( 0 -- 納期(NDATE) , 他 -- 入荷日(NDATE1) )
         gblnSIEndDate = False
 
 
@@ -261,10 +258,10 @@ Partial Public Class mFrm集計明細会社DD
     Public Sub sub明細_new()
 
 
-        ' The bound 20 matches the item loop in subAllURIAGE_spr_Item, and the two must stay
+        ' The bound C_明細 matches the item loop in subAllURIAGE_spr_Item, and the two must stay
         ' equal.
-        For int基本 As Integer = 1 To 20
-            gPara明細(int基本).blnGetFlag = False
+        For int明細 As Integer = 1 To C_明細
+            gPara明細(int明細).blnGetFlag = False
         Next
 
     End Sub
@@ -290,7 +287,7 @@ Partial Public Class mFrm集計明細会社DD
 
 
         'ソート順に関する宣言
-        For intソート順 As Integer = 1 To 5
+        For intソート順 As Integer = 1 To C_ソート
 
             gParaソート(intソート順).blnSort_Flag = False
             gParaソート(intソート順).strSort_Name = ""
@@ -302,7 +299,7 @@ Partial Public Class mFrm集計明細会社DD
     Public Sub subヒント_new()
 
         'ヒントに関する宣言
-        For intヒント As Integer = 1 To 10
+        For intヒント As Integer = 1 To C_ヒント
 
             gParaヒント(intヒント).strHinto = ""
 
@@ -654,18 +651,18 @@ Partial Public Class mFrm集計明細会社DD
     Private Sub subAllURIAGE_spr_Item(ByVal int取得 As Integer)
 
         'SQL関数に取得項目を記入
-        Dim STRナン As String
-        STRナン = mstr取得(int取得)
+        Dim str取得 As String
+        str取得 = mstr取得(int取得)
 
         ' Only items 1 to 4 and 13 to 16 add a column, and a set flag for any other index is
         ' ignored here. Each column starts with a comma, so at least one column must already be in
         ' mstrSQL_Item.
-        For int計算項目 As Integer = 1 To 20
+        For int計算項目 As Integer = 1 To C_明細
             If gPara明細(int計算項目).blnGetFlag = True Then
                 Dim strName As String
-                ' The alias joins the fetched-item prefix to the detail suffix, e.g. mstr取得(C_担当)
+                ' The alias joins the fetched-item prefix to the detail suffix, e.g. mstr取得(11)
                 ' "SURI" with "_KOSU" gives SURI_KOSU.
-                strName = STRナン & mstr明細(int計算項目)
+                strName = str取得 & mstr明細(int計算項目)
                 Select Case int計算項目
                     Case 1    '個数
 

@@ -1,27 +1,11 @@
 Option Strict Off
 Option Explicit On
-Imports VB = Microsoft.VisualBasic
 Partial Public Class mFrm集計明細会社DD
 	Inherits System.Windows.Forms.Form
-	
-	
-	'-----------------------------------------------------------------------------------------
-	'   共通変数
-	'-----------------------------------------------------------------------------------------
-	
-	'担当者項目の固定
-
-	'-----------------------------------------------------------------------------------------
-	'   変数の定義 
-	'-----------------------------------------------------------------------------------------
-
-    '変数
-	'SQL文字列変数
-	'テーブル結合済チェック
 
 	'-----------------------------------------------------------------------------------------
     '   SQL文の作成(TZ)
-    '   引数  ：(I) int取得 : 取得データ区分 0:データ 1:前年 …etc
+    '   引数  ：(I) int取得 : 取得区分（mstr取得の添字） 26
 	'-----------------------------------------------------------------------------------------
     Private Sub subMake_SQL_TimeZone(ByVal int取得 As Integer)
 		'SQL文を空にします。
@@ -104,7 +88,7 @@ Partial Public Class mFrm集計明細会社DD
 
 	'-----------------------------------------------------------------------------------------
 	'   SQL文の作成(URIAGE 売上分析用)
-	'   引数  ：(I) int取得 : 取得データ区分 0:データ 1:前年 …etc
+	'   引数  ：(I) int取得 : 取得区分（mstr取得の添字） 23〜25
 	'-----------------------------------------------------------------------------------------
 	Private Sub subMake_SQL_URIAGE(ByVal int取得 As Integer)
 		'SQL文を空にします。
@@ -122,7 +106,7 @@ Partial Public Class mFrm集計明細会社DD
 		mstrSQL_Item = ""
 
 		'êFROM文作成 ====================================================================================================
-		'￭「URIAGE」（売上データ）をMainとします。通常の場合、Mainから各マスターリンクを引きます。
+		'￭「URTZM」（売上データ）をMainとします。通常の場合、Mainから各マスターリンクを引きます。
 		mstrSQL_From = " FROM  URTZM A "
 
 		'ê WHERE文作成 ===================================================================================================
@@ -213,7 +197,7 @@ Partial Public Class mFrm集計明細会社DD
 			End If
 
 			Select Case int番号
-				' These item numbers add no GROUP BY term (they select a constant 0), so no
+				' These item numbers add no GROUP BY term (17, 31 and 38-45 select a constant 0; 47-50 select nothing), so no
 				' separator is written to the GROUP BY list for them. A new item that adds a
 				' group term must stay out of this list, and one that adds none must be put in
 				' it, or the clause gets a stray or missing comma. The first item with a term
@@ -292,11 +276,11 @@ Partial Public Class mFrm集計明細会社DD
 					mstrSQL_Head = mstrSQL_Head + " NVL(A.TANTO,  0 )  " + mstr基本(int番号)
 					mstrSQL_Group = mstrSQL_Group + " A.TANTO "
 
-				Case 12  '売上客数 
+				Case 12  '顧客 
 					mstrSQL_Head = mstrSQL_Head + " NVL(A.KYAKU,  0 ) AS " + mstr基本(int番号)
 					mstrSQL_Group = mstrSQL_Group + " A.KYAKU "
 
-				Case 13  '取引先 
+				Case 13  '客層 
 					mstrSQL_Head = mstrSQL_Head + " NVL(A.KYKSO,  0 ) AS " + mstr基本(int番号)
 					mstrSQL_Group = mstrSQL_Group + " A.KYKSO "
 
@@ -459,7 +443,7 @@ Partial Public Class mFrm集計明細会社DD
 
 	'-----------------------------------------------------------------------------------------
 	'   売上文固有項目項目部分のSQL文作成
-	'   引数  ：(I) int取得 : 取得データ区分 0:データ 1:前年 …etc
+	'   引数  ：(I) int取得 : 取得区分（mstr取得の添字） 23〜25
 	'-----------------------------------------------------------------------------------------
 	Private Sub subURIAGE_Item(ByVal int取得 As Integer)
 
@@ -487,7 +471,7 @@ Partial Public Class mFrm集計明細会社DD
 
 	'-----------------------------------------------------------------------------------------
 	'   売上文固有項目項目部分のSQL文作成(通常データ)
-	'   引数  ：(I) int取得 : 取得データ区分 0:データ 1:前年 …etc
+	'   引数  ：(I) int取得 : 取得区分（mstr取得の添字） 23/24/55
 	'-----------------------------------------------------------------------------------------
 	Private Sub subItemU_通常(ByVal int取得 As Integer)
 
@@ -497,9 +481,9 @@ Partial Public Class mFrm集計明細会社DD
 		'取得項目名を編集します。
 		str固有項目 = mstr取得(int取得)
 
-		' gPara明細 and mstr明細 are read at indexes 1 to 20, so both need at least 21 elements. Only
+		' gPara明細 and mstr明細 are read at indexes 1 to C_明細, so both need at least C_明細 + 1 elements. Only
 		' details 1 to 4, 12, 14 and 15 emit a column; other requested details add nothing.
-		For int明細数 = 1 To 20
+		For int明細数 = 1 To C_明細
 
 			If gPara明細(int明細数).blnGetFlag = True Then  '取得する場合
 
@@ -542,7 +526,7 @@ Partial Public Class mFrm集計明細会社DD
 
 	'-----------------------------------------------------------------------------------------
 	'   売上文固有項目項目部分のSQL文作成(値引きデータ)
-	'   引数  ：(I) int取得 : 取得データ区分 0:データ 1:前年 …etc
+	'   引数  ：(I) int取得 : 取得区分（mstr取得の添字） 25
 	'-----------------------------------------------------------------------------------------
 	Private Sub subItemU_値引(ByVal int取得 As Integer)
 
@@ -557,11 +541,11 @@ Partial Public Class mFrm集計明細会社DD
 			' The leading plus is a unary sign and leaves the sum unchanged.
 			mstrSQL_Item = mstrSQL_Item + " ,+" + "SUM(NVL(A.NEBK ,0 )) AS " & str取得項目名
 		End If
-		'￭ 売上額
-		If gPara明細(C_担当).blnGetFlag = True Then
+		'￭ 値引
+		If gPara明細(11).blnGetFlag = True Then
 			'先頭に取得項目名を付加します。
-			str取得項目名 = str固有項目 & mstr明細(C_担当)
-			' When detail slot C_担当 (11) is requested, the same discount total is returned again
+			str取得項目名 = str固有項目 & mstr明細(11)
+			' When detail slot 11 is requested, the same discount total is returned again
 			' under that slot's alias.
 			mstrSQL_Item = mstrSQL_Item + " ,+" + "SUM(NVL(A.NEBK ,0 )) AS " & str取得項目名
 		End If

@@ -8,7 +8,7 @@ Partial Public Class mFrm集計明細会社DD
 	'=========================================================================================
 	Private Sub subURIAGE_Where()
 		Dim i As Integer
-		Dim work1, work2 As Long
+		Dim lng開始, lng終了 As Long
 		
 		For i = 1 To C_基本
 			' This join to F by time of day is added whenever the time-zone entry's intGroup is
@@ -23,10 +23,10 @@ Partial Public Class mFrm集計明細会社DD
 			If gPara基本(i).blnWhereFlag = True Then
 				Select Case i
 					Case C_日付
-						' The plain date condition is skipped while entry 2 is filtered, so the
-						' date range is not applied twice when that entry builds its own
-						' condition.
-						If gPara基本(2).blnWhereFlag = False Then
+						' While entry 2 (C_時間) is filtered, no plain date condition is added;
+						' entry 2 itself adds nothing here (only C_時間帯 builds a combined
+						' date and time range).
+						If gPara基本(C_時間).blnWhereFlag = False Then
 							If gPara基本(i).lngFrom = gPara基本(i).lngTo Then
 								mstrSQL_Where = mstrSQL_Where & "  AND  A.DDATE = " & CStr(gPara基本(i).lngFrom)
 							Else
@@ -43,11 +43,11 @@ Partial Public Class mFrm集計明細会社DD
 						If gPara基本(C_日付).blnWhereFlag = True Then
 							' Date and time are packed into one number, so the BETWEEN spans days
 							' as a single range. For example, date value 5 with time 123000 gives
-							' 5123000. work1 and work2 are Long, so an 8-digit date times 1000000
+							' 5123000. lng開始 and lng終了 are Long, so an 8-digit date times 1000000
 							' stays within range.
-							work1 = gPara基本(C_日付).lngFrom * 1000000 + gPara基本(i).lngFrom
-							work2 = gPara基本(C_日付).lngTo * 1000000 + gPara基本(i).lngTo
-							mstrSQL_Where = mstrSQL_Where & "  AND  (A.DDATE * 1000000) + A.UTIME  BETWEEN " & CStr(work1) & " AND " & CStr(work2)
+							lng開始 = gPara基本(C_日付).lngFrom * 1000000 + gPara基本(i).lngFrom
+							lng終了 = gPara基本(C_日付).lngTo * 1000000 + gPara基本(i).lngTo
+							mstrSQL_Where = mstrSQL_Where & "  AND  (A.DDATE * 1000000) + A.UTIME  BETWEEN " & CStr(lng開始) & " AND " & CStr(lng終了)
 						End If
 					Case C_TENPO
 						' In free-selection mode mstrWhereInTenpo supplies all the condition text

@@ -6,12 +6,7 @@ Imports clsKMF
 
 Partial Public Class mFrm集計明細会社DD
 	Inherits System.Windows.Forms.Form
-	
-	'UPGRADE_WARNING: 配列 gPara基本 は、新しい時点で初期化する必要があります。 181113
-	'UPGRADE_WARNING: 配列 gPara明細 は、新しい時点で初期化する必要があります。 181113
-	
-	'店及び季節が４つに絞り込まれていないことを示すフラグ
-	
+
 	Private Sub subYOSAN_Item(ByVal int取得 As Integer)
 		'予算項目設定取得
 		
@@ -22,7 +17,7 @@ Partial Public Class mFrm集計明細会社DD
 		str項目 = mstr取得(int取得)
 		
 		
-		For int明細 = 1 To 20
+		For int明細 = 1 To C_明細
 			If gPara明細(int明細).blnGetFlag = True Then
 				str列名 = str項目 & mstr明細(int明細)
 				Select Case int明細
@@ -419,7 +414,7 @@ Partial Public Class mFrm集計明細会社DD
 									mstrSQL_Where = mstrSQL_Where & "  AND  NVL(I.GRUP, 0 ) BETWEEN " & .lngFrom & " AND " & .lngTo
 								End If
 							End If
-						Case 37 '行態コード
+						Case 37 '業態コード
 							If .lngFrom <> 0 Or .lngTo < 999 Then
 								If blnTable(7) = False Then
 									Call subTENPO_ADD()

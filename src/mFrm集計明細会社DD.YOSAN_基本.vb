@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports VB = Microsoft.VisualBasic
 Partial Public Class mFrm集計明細会社DD
 	Inherits System.Windows.Forms.Form
 
@@ -84,7 +83,7 @@ Partial Public Class mFrm集計明細会社DD
 
         ' This runs for every int取得, after the grouping builder, and rebuilds mstrHAVING_Yosan
         ' from scratch.
-        Call subWHere_Yosan_Up0()
+        Call subWhere_Yosan_Up0()
 
     End Sub
 
@@ -92,7 +91,7 @@ Partial Public Class mFrm集計明細会社DD
     ''' Builds the HAVING clause from the items flagged in gPara明細, keeping only groups with a
     ''' positive total in at least one flagged amount.
     ''' </summary>
-    Private Sub subWHere_Yosan_Up0()
+    Private Sub subWhere_Yosan_Up0()
         '================================================================================
         '機能予算入力HAVING
 
@@ -100,17 +99,15 @@ Partial Public Class mFrm集計明細会社DD
         Dim intCnt As Integer
 
         '------------------------------------------------------------------------------------
-        Dim intDo外 As Integer
 
-        ' C_酒級 is the highest index read from gPara明細, so that array must reach index 14.
-        intDo外 = C_酒級
+        ' 14 is the highest index the loop below reads from gPara明細, so that array must reach it.
 
         intCnt = 0
         ' The opening parenthesis keeps the ORed conditions together as one clause; it is closed
         ' after the loop.
         mstrHAVING_Yosan = " HAVING ( "
 
-        For i = 1 To intDo外
+        For i = 1 To 14
             '予算入力項目で対象になるものだけを設定する
             Select Case i
 

@@ -6,19 +6,6 @@ Partial Public Class mFrm集計明細会社DD
 
 #End Region
 
-    '取得区分を判断する為に、取得区分[int取得]ini１件目(区分)
-
-    '品番単位で、棚＆等級別等を表示しているflag
-
-    '棚＆状況別在庫(MKUBN=2)で、棚＆等級別等を表示している（サイズも）
-
-    'gintKaisya_S gintKaisya_E
-
-    '取得項目
-
-    'ヒント
-
-
 #Region "　在庫 SQL 作成 - subMake_SQL_ZAIKO"
 
     ''' <summary>
@@ -80,7 +67,7 @@ Partial Public Class mFrm集計明細会社DD
         Call subZAIKO_Item(int取得)
         '--------------------  Where Add  -----------------
         Call subZAIKO_Where()
-        '--------------------  マージ・実行  -----------------
+        '--------------------  マージ  -----------------
 
         mstrSQL = mstrSQL_Head & _
                   mstrSQL_Item & _
@@ -97,20 +84,18 @@ Partial Public Class mFrm集計明細会社DD
     ''' matching GROUP BY expression. The column alias is mstr基本 indexed by the code.
     ''' </summary>
     Private Sub subZAIKO_基本()
-        Dim blnGRUP As Boolean
         Dim intBase As Integer
-        Dim intKMF項目 As Integer
+        Dim int基本 As Integer
 
-        blnGRUP = False
         For intBase = 0 To mintGROUP_Max
-            intKMF項目 = mintGroup(intBase)
+            int基本 = mintGroup(intBase)
 
-            'FROM Add
+            'SELECT区切り
             ' Later entries put their comma in front of their own column.
             If intBase > 0 Then
                 mstrSQL_Head = mstrSQL_Head & " , "
             End If
-            Select Case intKMF項目
+            Select Case int基本
                 ' These two lists must match the codes below that append to mstrSQL_Group, or
                 ' GROUP BY gets a stray or missing comma. The first of them opens GROUP BY.
                 Case 1, 3, 4, 5, 6, 7, 8, 9, 10, 14, 15, 16, 19, 26, 27
@@ -121,21 +106,21 @@ Partial Public Class mFrm集計明細会社DD
                     If mstrSQL_Group = "" Then mstrSQL_Group = " GROUP BY  " Else mstrSQL_Group = mstrSQL_Group & " , "
             End Select
 
-            Select Case intKMF項目
+            Select Case int基本
                 Case 1 '伝票日付
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.S_DATE, 0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.S_DATE, 0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.S_DATE "
                 Case 2 '伝票NO
                     ' Codes that only select the constant 0 keep the column layout the same for
                     ' every code and add nothing to GROUP BY.
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(int基本)
 
                 Case 3 '店舗
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.TENPO, 0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.TENPO, 0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.TENPO "
 
-                Case 4 '取引先コード（伝票）
-                    mstrSQL_Head = mstrSQL_Head & " NVL(C.GRUP,  0 ) AS " & mstr基本(intKMF項目)
+                Case 4 '店部グループ
+                    mstrSQL_Head = mstrSQL_Head & " NVL(C.GRUP,  0 ) AS " & mstr基本(int基本)
                     ' Columns from joined tables are grouped by their NVL form, the same
                     ' expression that is selected. Columns of A are grouped by the plain column,
                     ' which the NVL in the select still matches.
@@ -150,145 +135,145 @@ Partial Public Class mFrm集計明細会社DD
                     End If
 
 
-                Case 5 '	取引先コード（商品）
-                    mstrSQL_Head = mstrSQL_Head & " NVL(B.GRUP,  0 ) AS " & mstr基本(intKMF項目)
+                Case 5 '	部門グループ
+                    mstrSQL_Head = mstrSQL_Head & " NVL(B.GRUP,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(B.GRUP,0) "
                     If blnTable(1) = False Then
                         Call subBUMON_Add()
                     End If
                 Case 6 '部門コード
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.BUMON, 0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.BUMON, 0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.BUMON "
                 Case 7 '仕入先
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SIIRE,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SIIRE,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.SIIRE,0) "
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()
                     End If
                 Case 8 'メーカー
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.MAKER,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.MAKER,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.MAKER,0) "
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()
                     End If
                 Case 9 '分類
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.CLASS,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.CLASS,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.CLASS,0) "
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()
                     End If
                 Case 10 'JAN
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.JAN, 0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.JAN, 0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.JAN "
                 Case 11 '集計 期（自）
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(int基本)
 
                 Case 12 '集計 期（至）
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(int基本)
 
                 Case 13  '集計日付
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(int基本)
 
                 Case 14 'ロスクイック
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SYUKYU,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SYUKYU,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.SYUKYU,0) "
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()
                     End If
                 Case 15 ' 棚おろし　----　レポット　"D.REPOT"
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.REPOT,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.REPOT,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.REPOT,0) "
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()
                     End If
                 Case 16 '棚番     
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.TANABAN,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.TANABAN,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.TANABAN,0) "
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()
                     End If
                 Case 17 ' 取得区分   
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(int基本)
                 Case 18 ' 備考   
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(intKMF項目)
-                Case 19 ' 入数    
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.ITAK,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(int基本)
+                Case 19 ' 委託区分    
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.ITAK,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.ITAK,0) "
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()
                     End If
 
                 Case 20 '温度帯  
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(int基本)
 
                 Case 21 ' 税込区分
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(int基本)
 
                 Case 22 '選択区分  
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(int基本)
                 Case 23 ' 入力区分   
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(int基本)
 
                 Case 24 ' 集計区分   
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(int基本)
                 Case 25 '取扱区分  
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS  " & mstr基本(int基本)
                 Case 26 '品番  
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.HINBAN,' ' ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.HINBAN,' ' ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.HINBAN "
                 Case 27 '色番  
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.COLONO, 0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.COLONO, 0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.COLONO "
                 Case 28 ' サイズNO  
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.SIZENO, 0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.SIZENO, 0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.SIZENO "
                 Case 29 '季節  
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.KISETU, 0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.KISETU, 0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.KISETU "
 
                 Case 30   'アパレル区分
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.HINKUBN2, 0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.HINKUBN2, 0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.HINKUBN2,0)"
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()
                     End If
                 Case 31      'サイズ区分
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(int基本)
                 Case 32      '色
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.COLOR,' ' ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.COLOR,' ' ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.COLOR "
                 Case 33      'サイズ
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.SSIZE,' ' ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.SSIZE,' ' ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.SSIZE "
 
                 Case 34 ' 担当者     
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.TANTO,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.TANTO,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.TANTO,0) "
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()
                     End If
                 Case 35 ' 登録日付   
-                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SSDATE,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(D.SSDATE,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(D.SSDATE,0) "
                     If blnTable(3) = False Then
                         Call subSYOHN_Add()
                     End If
                 Case 36 ' 店部門   
-                    mstrSQL_Head = mstrSQL_Head & " NVL(I.GRUP,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(I.GRUP,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(I.GRUP,0) "
                     If blnTable(7) = False Then
                         Call subTENPO_ADD()
                     End If
                 Case 37 '業態コード   
-                    mstrSQL_Head = mstrSQL_Head & " NVL(I.GYOUTAICD,  0 ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(I.GYOUTAICD,  0 ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " NVL(I.GYOUTAICD,0) "
                     If blnTable(7) = False Then
                         Call subTENPO_ADD()
                     End If
                 Case 38 To 45
-                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " 0 AS " & mstr基本(int基本)
                 Case 46
-                    mstrSQL_Head = mstrSQL_Head & " NVL(A.KAISYA,0  ) AS " & mstr基本(intKMF項目)
+                    mstrSQL_Head = mstrSQL_Head & " NVL(A.KAISYA,0  ) AS " & mstr基本(int基本)
                     mstrSQL_Group = mstrSQL_Group & " A.KAISYA "
                 Case Else
             End Select
@@ -297,20 +282,18 @@ Partial Public Class mFrm集計明細会社DD
     End Sub
 
     ''' <summary>
-    ''' Appends the aggregate columns for each gPara明細 entry 1 to 20 whose blnGetFlag is set.
-    ''' gPara明細 must hold at least index 20.
+    ''' Appends the aggregate columns for each gPara明細 entry 1 to C_明細 whose blnGetFlag is set.
+    ''' gPara明細 must hold at least index C_明細.
     ''' </summary>
     Private Sub subZAIKO_Item(ByVal int取得 As Integer)
         Dim i As Integer
-        Dim j As Integer
         Dim strName As String
 
-        j = int取得
 
         ' Each alias is this prefix followed by mstr明細(i), so one prefix serves every figure of
         ' the same int取得.
-        strName = mstr取得(j)
-        For i = 1 To 20
+        strName = mstr取得(int取得)
+        For i = 1 To C_明細
             If gPara明細(i).blnGetFlag Then
                 Select Case i
                     Case 1 '2:伝票個数	伝データ入力本数
