@@ -31,30 +31,30 @@ Namespace Oracle.DataAccess.Client
         End Property
 
         Public Sub Open()
-            Dim b As New NpgsqlConnectionStringBuilder()
+            Dim csb As New NpgsqlConnectionStringBuilder()
             For Each strPart As String In ConnectionString.Split(";"c)
                 Dim i As Integer = strPart.IndexOf("="c)
                 If i < 0 Then Continue For
                 Dim strValue As String = strPart.Substring(i + 1).Trim()
                 Select Case strPart.Substring(0, i).Trim().ToUpperInvariant()
-                    Case "USER ID" : b.Username = strValue
-                    Case "PASSWORD" : b.Password = strValue
+                    Case "USER ID" : csb.Username = strValue
+                    Case "PASSWORD" : csb.Password = strValue
                     Case "DATA SOURCE"
                         ' host[:port][/database]
                         Dim j As Integer = strValue.IndexOf("/"c)
                         If j >= 0 Then
-                            b.Database = strValue.Substring(j + 1)
+                            csb.Database = strValue.Substring(j + 1)
                             strValue = strValue.Substring(0, j)
                         End If
                         j = strValue.IndexOf(":"c)
                         If j >= 0 Then
-                            b.Port = CInt(strValue.Substring(j + 1))
+                            csb.Port = CInt(strValue.Substring(j + 1))
                             strValue = strValue.Substring(0, j)
                         End If
-                        b.Host = strValue
+                        csb.Host = strValue
                 End Select
             Next
-            mcnn = New NpgsqlConnection(b.ConnectionString)
+            mcnn = New NpgsqlConnection(csb.ConnectionString)
             mcnn.Open()
         End Sub
 
@@ -109,124 +109,124 @@ Namespace Oracle.DataAccess.Client
     Public Class OracleDataReader
         Inherits DbDataReader
 
-        Private ReadOnly r As DbDataReader
+        Private ReadOnly mrdr As DbDataReader
 
         Friend Sub New(ByVal rdr As DbDataReader)
-            r = rdr
+            mrdr = rdr
         End Sub
 
         Public Overrides Sub Close()
-            r.Close()
+            mrdr.Close()
         End Sub
         Public Overrides Function GetSchemaTable() As DataTable
-            Return r.GetSchemaTable()
+            Return mrdr.GetSchemaTable()
         End Function
         Public Overrides ReadOnly Property Depth As Integer
             Get
-                Return r.Depth
+                Return mrdr.Depth
             End Get
         End Property
         Public Overrides ReadOnly Property FieldCount As Integer
             Get
-                Return r.FieldCount
+                Return mrdr.FieldCount
             End Get
         End Property
         Public Overrides ReadOnly Property HasRows As Boolean
             Get
-                Return r.HasRows
+                Return mrdr.HasRows
             End Get
         End Property
         Public Overrides ReadOnly Property IsClosed As Boolean
             Get
-                Return r.IsClosed
+                Return mrdr.IsClosed
             End Get
         End Property
         Public Overrides ReadOnly Property RecordsAffected As Integer
             Get
-                Return r.RecordsAffected
+                Return mrdr.RecordsAffected
             End Get
         End Property
         Default Public Overrides ReadOnly Property Item(ordinal As Integer) As Object
             Get
-                Return r(ordinal)
+                Return mrdr(ordinal)
             End Get
         End Property
         Default Public Overrides ReadOnly Property Item(name As String) As Object
             Get
-                Return r(name)
+                Return mrdr(name)
             End Get
         End Property
         Public Overrides Function GetBoolean(ordinal As Integer) As Boolean
-            Return r.GetBoolean(ordinal)
+            Return mrdr.GetBoolean(ordinal)
         End Function
         Public Overrides Function GetByte(ordinal As Integer) As Byte
-            Return r.GetByte(ordinal)
+            Return mrdr.GetByte(ordinal)
         End Function
         Public Overrides Function GetBytes(ordinal As Integer, dataOffset As Long, buffer() As Byte, bufferOffset As Integer, length As Integer) As Long
-            Return r.GetBytes(ordinal, dataOffset, buffer, bufferOffset, length)
+            Return mrdr.GetBytes(ordinal, dataOffset, buffer, bufferOffset, length)
         End Function
         Public Overrides Function GetChar(ordinal As Integer) As Char
-            Return r.GetChar(ordinal)
+            Return mrdr.GetChar(ordinal)
         End Function
         Public Overrides Function GetChars(ordinal As Integer, dataOffset As Long, buffer() As Char, bufferOffset As Integer, length As Integer) As Long
-            Return r.GetChars(ordinal, dataOffset, buffer, bufferOffset, length)
+            Return mrdr.GetChars(ordinal, dataOffset, buffer, bufferOffset, length)
         End Function
         Public Overrides Function GetDataTypeName(ordinal As Integer) As String
-            Return r.GetDataTypeName(ordinal)
+            Return mrdr.GetDataTypeName(ordinal)
         End Function
         Public Overrides Function GetDateTime(ordinal As Integer) As Date
-            Return r.GetDateTime(ordinal)
+            Return mrdr.GetDateTime(ordinal)
         End Function
         Public Overrides Function GetDecimal(ordinal As Integer) As Decimal
-            Return r.GetDecimal(ordinal)
+            Return mrdr.GetDecimal(ordinal)
         End Function
         Public Overrides Function GetDouble(ordinal As Integer) As Double
-            Return r.GetDouble(ordinal)
+            Return mrdr.GetDouble(ordinal)
         End Function
         Public Overrides Function GetEnumerator() As IEnumerator
-            Return r.GetEnumerator()
+            Return mrdr.GetEnumerator()
         End Function
         Public Overrides Function GetFieldType(ordinal As Integer) As Type
-            Return r.GetFieldType(ordinal)
+            Return mrdr.GetFieldType(ordinal)
         End Function
         Public Overrides Function GetFloat(ordinal As Integer) As Single
-            Return r.GetFloat(ordinal)
+            Return mrdr.GetFloat(ordinal)
         End Function
         Public Overrides Function GetGuid(ordinal As Integer) As Guid
-            Return r.GetGuid(ordinal)
+            Return mrdr.GetGuid(ordinal)
         End Function
         Public Overrides Function GetInt16(ordinal As Integer) As Short
-            Return r.GetInt16(ordinal)
+            Return mrdr.GetInt16(ordinal)
         End Function
         Public Overrides Function GetInt32(ordinal As Integer) As Integer
-            Return r.GetInt32(ordinal)
+            Return mrdr.GetInt32(ordinal)
         End Function
         Public Overrides Function GetInt64(ordinal As Integer) As Long
-            Return r.GetInt64(ordinal)
+            Return mrdr.GetInt64(ordinal)
         End Function
         Public Overrides Function GetName(ordinal As Integer) As String
-            Return r.GetName(ordinal)
+            Return mrdr.GetName(ordinal)
         End Function
         Public Overrides Function GetOrdinal(name As String) As Integer
-            Return r.GetOrdinal(name)
+            Return mrdr.GetOrdinal(name)
         End Function
         Public Overrides Function GetString(ordinal As Integer) As String
-            Return r.GetString(ordinal)
+            Return mrdr.GetString(ordinal)
         End Function
         Public Overrides Function GetValue(ordinal As Integer) As Object
-            Return r.GetValue(ordinal)
+            Return mrdr.GetValue(ordinal)
         End Function
         Public Overrides Function GetValues(values() As Object) As Integer
-            Return r.GetValues(values)
+            Return mrdr.GetValues(values)
         End Function
         Public Overrides Function IsDBNull(ordinal As Integer) As Boolean
-            Return r.IsDBNull(ordinal)
+            Return mrdr.IsDBNull(ordinal)
         End Function
         Public Overrides Function NextResult() As Boolean
-            Return r.NextResult()
+            Return mrdr.NextResult()
         End Function
         Public Overrides Function Read() As Boolean
-            Return r.Read()
+            Return mrdr.Read()
         End Function
     End Class
 

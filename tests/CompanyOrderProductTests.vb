@@ -224,8 +224,7 @@ Public Class CompanyOrderProductTests
     Public Sub ItemNumbersIgnoreTheStocktakeScopeOfAnEarlierKind()
         Dialog.Clear()
         Dialog.Exec(TANAKAN, "INSERT INTO HINBAN (KAISYA, MAKER, HINBAN, ITEM) VALUES (1, 5, 'A1', 3)")
-        Dim dtb As DataTable = Dialog.Run({51, 69}, {8, 26}, {1}, Sub(f) f.gblnTanaJanFlag = True)
-        Assert.Equal({"GMAKER=5,GHINBAN=A1,URIALL_KOSU=0,HINBAN_KOSU=3"}, Dialog.Rows(dtb))
+        Assert.Equal({"GMAKER=5,GHINBAN=A1,URIALL_KOSU=0,HINBAN_KOSU=3"}, Dialog.Rows(Dialog.Run({51, 69}, {8, 26}, {1}, Sub(f) f.gblnTanaJanFlag = True)))
     End Sub
 
     <Fact>

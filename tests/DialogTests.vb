@@ -1,10 +1,10 @@
 ' What the dialog does around the kinds: group keys that join the masters, free lists, customer
 ' code conversion, totals 41 to 49, sort and slot, cancel, refused queries. Sales (kind 23 over
-' URTZM, items 1 KOSU and 2 DKEI) carries each job unless the job needs another kind.
+' URTZM, items 1 KOSU and 2 DKEI) carries each test unless it needs another kind.
 Imports System.IO
 Imports System.Windows.Forms
 
-Public Class DialogJobTests
+Public Class DialogTests
 
     ''' <summary>Sales rows of company 1 (DELDATE 0, KUBN 1, MKUBN 0), one per value list.</summary>
     Private Shared Function Uri(ByVal strCols As String, ByVal ParamArray strRows() As String) As String
@@ -88,10 +88,10 @@ Public Class DialogJobTests
                     "INSERT INTO TNATZ (KAISYA, DELDATE, TNAERR, KUBN, MKUBN, TENPO, TANA, JAN, BUMON, SDATE, STIME, KOSU, DKEI) VALUES " &
                     "(1, 0, 0, 1, 0, 1, 1, 501, 10, 1, 0, 99, 990), (1, 0, 0, 1, 0, 1, 1, 501, 10, 2, 0, 1, 10), " &
                     "(1, 0, 0, 1, 0, 1, 1, 502, 11, 1, 0, 2, 20), (1, 0, 0, 1, 0, 1, 2, 503, 12, 1, 0, 4, 40)")
-        Dim r = Function(g As Integer) Dialog.Rows(Dialog.Run({32}, {g}, {1, 2}))
-        Assert.Equal({"GBUNRI=0,TANA_L_KOSU=4,TANA_L_DKEI=40", "GBUNRI=100,TANA_L_KOSU=1,TANA_L_DKEI=10", "GBUNRI=200,TANA_L_KOSU=2,TANA_L_DKEI=20"}, r(5))
-        Assert.Equal({"GDBNRI=0,TANA_L_KOSU=6,TANA_L_DKEI=60", "GDBNRI=7,TANA_L_KOSU=1,TANA_L_DKEI=10"}, r(4))
-        Assert.Equal({"GCLASS=0,TANA_L_KOSU=6,TANA_L_DKEI=60", "GCLASS=5,TANA_L_KOSU=1,TANA_L_DKEI=10"}, r(9))
+        Dim run = Function(intGroup As Integer) Dialog.Rows(Dialog.Run({32}, {intGroup}, {1, 2}))
+        Assert.Equal({"GBUNRI=0,TANA_L_KOSU=4,TANA_L_DKEI=40", "GBUNRI=100,TANA_L_KOSU=1,TANA_L_DKEI=10", "GBUNRI=200,TANA_L_KOSU=2,TANA_L_DKEI=20"}, run(5))
+        Assert.Equal({"GDBNRI=0,TANA_L_KOSU=6,TANA_L_DKEI=60", "GDBNRI=7,TANA_L_KOSU=1,TANA_L_DKEI=10"}, run(4))
+        Assert.Equal({"GCLASS=0,TANA_L_KOSU=6,TANA_L_DKEI=60", "GCLASS=5,TANA_L_KOSU=1,TANA_L_DKEI=10"}, run(9))
     End Sub
 
     <Fact>
